@@ -19,7 +19,7 @@ Partial Public Class Form1
     ''' many Application.DoEvents calls let other handlers run partway through, so shared fields can
     ''' change during a pass.
     ''' </summary>
-    Private Sub Main(sender As Object, e As EventArgs)
+    Private Sub Main(sender As Object, e As EventArgs) Handles Timer2.Tick
         ' A fresh filter is made for every pass. Its LessonId is filled from the browser URL and
         ' ends up in the Dovednost column of each stored row, or is replaced by "practice" when
         ' the lesson cannot be confirmed.
@@ -392,10 +392,11 @@ Partial Public Class Form1
             ' changed.
             If mujThread <> AktivniThread Then GoTo konecSub
             ' Debounce check: the pass continues only if the page reading equals the stored prvni
-            ' value. The "x" suffix keeps this key non-empty, so once prvni has been cleared, no
-            ' reading can match until prvni is set to a new reading.
+            ' value. A new reading is stored and confirmed by a second pass through Timer2. The "x"
+            ' suffix keeps this key non-empty, so a cleared prvni never matches.
             If typ & zadani & odpoved & "x" <> prvni Then
-                prvni = ""
+                prvni = typ & zadani & odpoved & "x"
+                Timer2.Start()
                 GoTo konecSub
             End If
             ' From here the pass commits to this exercise and resets the per-exercise answer,
@@ -1656,5 +1657,28 @@ konecSub:
         End If
         ' With Ladeni on, NactiDefinice is called after every pass.
         If Ladeni = True Then NactiDefinice()
+    End Sub
+    ''' <summary>
+    ''' Watches the page for a new state through a cheap signature of it (address and visible
+    ''' text). On a change, or when prvni has been cleared after a failure, it raises AktivniThread
+    ''' so that a running pass gives way, and starts Timer2 for a new pass of Main.
+    ''' </summary>
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        Try
+            Dim stav As String = driver.ExecuteJavaScript(Of String)("return location.href + '\n' + (document.body ? document.body.innerText : '');")
+            If stav <> StavStranky Or prvni = "" Then
+                StavStranky = stav
+                AktivniThread += 1
+                Timer2.Start()
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ' Lets the pending events run, so that a newer page state seen by Timer1 supersedes the pass.
+    Private Sub Primary()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+        Next
     End Sub
 End Class

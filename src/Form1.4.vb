@@ -37,6 +37,73 @@ Partial Public Class Form1
     Dim TlacitkoMikrofon As String
     Dim TlacitkoMikrofonNew As String
     Dim PosledniAkce As Integer
+    Public Declare Function ShowWindow Lib "user32.dll" (ByVal hWnd As Integer, ByVal nCmdShow As Integer) As Boolean
+    Dim AktivniThread As Long
+    Dim StavStranky As String = ""
+    Dim Autocontinue As Boolean
+    Dim AutocontinueFull As Boolean
+    Dim Brutus As Boolean
+    Dim HledejNonstop As Boolean
+    Dim HledejVetu As String = ""
+    Dim SuperLovec As Boolean
+    Dim Hlaseno As Integer
+    Dim HlasZadaniZapnut As Boolean
+    Dim HlasZadaniZpozden As Boolean
+    Dim prepinat As Boolean
+    Dim Nalezeno As String()
+    Dim SlovaNalezeno As String()()
+    Dim SlovaDuplicita As Boolean(,)
+    Dim SlovaOdpoved As List(Of String)
+    Dim SlovaAlternativa As List(Of String)
+    Dim pole As Integer(,)
+    Dim tolerancePocet As Integer()
+    Dim cislo As Integer
+    Dim sirka As Integer
+    Dim Tema As String
+    Dim TemaMinule As String
+    Dim MaxPocetSlovShoda As Integer
+    Dim MaxPomerSlovShoda As Single
+    Dim PouzitoBankaHlas As List(Of String)
+    Dim OdpovezenoNaMikrofon As Boolean
+    Dim OdpovezenoNaMikrofonThread As Long
+    Dim OdpovezenoNaMikrofonVeta As String = ""
+    Dim Prenos As Boolean
+    Dim Oklikavej As Integer
+    Dim OknaProhlizece As List(Of String)
+    Dim DuomeOkno As String
+    Dim DuomePrepnuto As Boolean
+    Dim VetaZadaniMinule As String = ""
+    Dim VetaZadaniZnak As String = ""
+    Dim NeznamaDovednost As Integer
+    Dim BeziMikrofon As Boolean
+    Dim PosledniVypsanoDoKonzole As String
+    Dim zvyrazneno As Boolean
+    Dim nahlaseno As Boolean
+    ' CSS selectors of the lesson site, read by NactiDefinice from Definice.txt in the data folder.
+    Dim NazevCviceni As String
+    Dim ZadaniProVyberoveCviceni As String
+    Dim ZadaniProDoplnovaniSlova As String
+    Dim ZadaniProDoplnovaniSlova2 As String
+    Dim ZadaniObycejne As String
+    Dim ZadaniObycejneCasti As String
+    Dim ZadaniObycejneStare As String
+    Dim ZadaniObycejneStareCs As String
+    Dim ZadaniDokonceteRozhovor As String
+    Dim ZadaniDoplnteUdaj As String
+    Dim ZadaniPrecteteSi As String
+    Dim OdpovedSpravneAlternativa As String
+    Dim OdpovedSpravneUplne As String
+    Dim OdpovedChybaText As String
+    Dim OdpovedChybaNazev As String
+    Dim JineSpravneReseni As String
+    Dim TextovePoleDoplnovaci As String
+    Dim TextovePoleDoplnovaciPolicko As String
+    Dim TlacitkaOdpovedi As String
+    Dim BankaSlovOblast As String
+    Dim TlacitkoBankaTyp1 As String
+    Dim TlacitkoBankaTyp2 As String
+    Dim TlacitkoBankaTyp3 As String
+    Dim MenuStudium As String
     <Runtime.InteropServices.DllImport("user32.dll")> Public Shared Function GetLastInputInfo(ByRef plii As LASTINPUTINFO) As Boolean
     End Function
     Dim lastInputInf As LASTINPUTINFO
@@ -47,7 +114,7 @@ Partial Public Class Form1
     Friend WithEvents Timer11 As System.Windows.Forms.Timer
     Friend WithEvents CheckBox6 As CheckBox
 
-    Private Sub RichTextBox1_DoubleClickSeznam(sender As Object, e As EventArgs)
+    Private Sub RichTextBox1_DoubleClickSeznam(sender As Object, e As EventArgs) Handles MyBase.DoubleClick
         ' Builds a report of every sentence logged as complete: the fourth column (index 3) holds
         ' the sentence, and each distinct sentence gets one line with its sentence count.
         Dim MssRows() As Data.DataRow = lower.Select("Kurz = 'Komplet'")
@@ -134,7 +201,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub RichTextBox1_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub RichTextBox1_DoubleClick(sender As Object, e As EventArgs) Handles RichTextBox1.DoubleClick
         'Zaznamenává větu jako kompletní a vrací zpět na prohlížeč.
         Try
             ' While CheckBox6 is checked, a double-click only toggles BlockDragging and returns.
@@ -459,7 +526,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         'Výběr hlasu
         Try
             ' Choosing the no-voice entry changes nothing about the speaker; it only returns
@@ -513,7 +580,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs)
+    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles TrackBar1.Scroll
         Try
             ' Applies the same rate rule as voice selection. An out-of-range rate or a missing
             ' voice is ignored by the Catch.
@@ -522,7 +589,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub TrackBar1_Click(sender As Object, e As EventArgs)
+    Private Sub TrackBar1_Click(sender As Object, e As EventArgs) Handles TrackBar1.Click
         Try
             ' Moves to the next alternative only when docestiny and altgr are both False and
             ' alternatives exist. The counter wraps around: with 3 alternatives, index 2 becomes

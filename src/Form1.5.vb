@@ -66,7 +66,7 @@ Partial Public Class Form1
     ''' AppActivate sits in its own Try, so a failed activation does not prevent NactiDefinice from
     ''' running. Data is saved only when ZpracovanoVet is positive.
     ''' </summary>
-    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         Try
             AppActivate(BrowserProcID)
         Catch ex As Exception
@@ -78,7 +78,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
         Try
             ' The flag is raised before Timer3 starts, so Mluvi is already True when the timer
             ' fires.
@@ -232,7 +232,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
         Try
             AppActivate(BrowserProcID)
         Catch ex As Exception
@@ -242,7 +242,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Acts once: the timer stops itself, then hands off to Timer3 with Mluvi already set.
     ''' </summary>
-    Private Sub Timer4_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer4_Tick(sender As Object, e As EventArgs) Handles Timer4.Tick
         Timer4.Stop()
         Mluvi = 1
         Timer3.Start()
@@ -253,7 +253,7 @@ Partial Public Class Form1
     ''' after the Try, so it is reset even when speaking throws, for example when ComboBox1 has no
     ''' selected item.
     ''' </summary>
-    Private Sub Promluv(sender As Object, e As EventArgs)
+    Private Sub Promluv(sender As Object, e As EventArgs) Handles Timer3.Tick
         Timer3.Stop()
         Mluvi = 1
 
@@ -370,8 +370,6 @@ Partial Public Class Form1
             Dim FileDialog As String
             FilePath = MojeSlozka
             FileDialog = "Vety*.csv"
-            Dim WordsSum As Long = 0
-            Dim WordsSumFiles As Long = 0
 
             'Jsou nalezeny soubory všechny soubory Vety* .csv ve složce Files
             If Directory.GetFiles(FilePath, FileDialog).Length = 0 Then
@@ -383,104 +381,7 @@ Partial Public Class Form1
             End If
 
             For Each DataFile As String In Directory.GetFiles(FilePath, FileDialog)
-                ' Both totals restart for every file, so one file's checksum never mixes with
-                ' another's.
-                WordsSum = 0 : WordsSumFiles = 0
-                ' Commits the rows of the previous file that passed. A later RejectChanges can
-                ' then undo only the current file's rows.
-                table.AcceptChanges()      'Commit předchozího načteného souboru
-                'Tady se načítají věty
-                Using vFILE As New Microsoft.VisualBasic.FileIO.TextFieldParser(DataFile, System.Text.Encoding.GetEncoding("Windows-1250"))
-                    vFILE.TextFieldType = FileIO.FieldType.Delimited
-                    ' Whitespace is not trimmed, so the character totals include surrounding
-                    ' spaces. The values stored at the row copy are trimmed.
-                    vFILE.TrimWhiteSpace = False
-                    vFILE.SetDelimiters(";")
-                    ' The first record is read and discarded as a header. A file holding only a
-                    ' header yields totals of 0 and 0 and passes with no rows.
-                    Dim delimitedFields() As String = vFILE.ReadFields()
-                    While Not (vFILE.EndOfData)
-                        Try
-                            delimitedFields = vFILE.ReadFields()
-                            'Hlídání počtu polí : 
-                            If delimitedFields.Length <> table.Columns.Count Then
-                                RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " má nesprávný počet polí a bude vyřazena." & vbCrLf)
-                                RichTextBox1.ScrollToCaret()
-                                Zapis = 1
-                                For z As Integer = 0 To delimitedFields.Length - 1
-                                    WordsSum = WordsSum + delimitedFields(z).Length
-                                Next
-                            ElseIf delimitedFields(5).Contains("Za hodinu se opět zapn") Or delimitedFields(5).Contains("They will be back in 1 hour.") Or delimitedFields(6).Contains("Za hodinu se opět zapn") Or delimitedFields(6).Contains("They will be back in 1 hour.") Then
-                                RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " není korektní větou kurzu a bude vyřazena." & vbCrLf)
-                                RichTextBox1.ScrollToCaret()
-                                Zapis = 1
-                                For z As Integer = 0 To delimitedFields.Length - 1
-                                    WordsSum = WordsSum + delimitedFields(z).Length
-                                Next
-                            Else
-                                ' For these Typ prompts, Overeno becomes "0" before the row is
-                                ' stored and before lengths are summed. A field of "12" therefore
-                                ' contributes 1 character, not 2.
-                                If delimitedFields(4) = "Napište v ceštine" Or delimitedFields(4) = "Napište v anglictine" Or delimitedFields(4) = "Preložte" Or
-                                delimitedFields(4) = "Reknete tuto vetu" Or delimitedFields(4) = "Vyberte chybející slovo" Or delimitedFields(4) = "Seradte slova, která slyšíte" Then
-                                    delimitedFields(1) = 0
-                                End If
-
-                                row = table.NewRow()
-                                For i As Integer = 0 To delimitedFields.Length - 1
-                                    row(i) = delimitedFields(i).Trim
-                                Next
-                                ' The row whose Cas text equals "11.11.2222 11:11:11.11" is the
-                                ' control row. It is never stored and never counted; field 5 holds
-                                ' the expected character total.
-                                If String.Format("{0:dd.MM.yyyy HH:mm:ss.ff}", delimitedFields(0)) = "11.11.2222 11:11:11.11" Then
-                                    ' Val gives 0 for non-numeric text, so a malformed total
-                                    ' causes a mismatch unless the file's counted total is also 0.
-                                    WordsSumFiles = Val(delimitedFields(5))
-                                    ' When the first two characters of Typ differ from verze, the
-                                    ' expected total is replaced by 666. The file then passes only
-                                    ' if its counted total happens to equal that number.
-                                    If delimitedFields(4).Trim.Substring(0, 2) <> verze.Substring(0, 2) Then WordsSumFiles = 666
-                                    ' Only the file named exactly Vety.csv (the pattern without
-                                    ' its asterisk) supplies Stanice, uzivatel and the CheckBox1
-                                    ' flag "-1".
-                                    If Path.GetFileName(DataFile) = FileDialog.Replace("*", "") Then
-                                        Stanice = delimitedFields(6)
-                                        If delimitedFields(2).Trim <> "" And delimitedFields(2).Trim <> "Config" Then uzivatel = delimitedFields(2)
-                                        If delimitedFields(1) = "-1" Then CheckBox1.Checked = True
-                                    End If
-                                Else
-                                    ' The first row seen with a given timestamp wins, across all
-                                    ' files. Later duplicates are skipped but still counted in the
-                                    ' total. Apostrophes are doubled so the filter string stays
-                                    ' valid.
-                                    If table.Select("Cas = '" & delimitedFields(0).Replace("'", "''") & "'").Length = 0 Then
-                                        table.Rows.Add(row)
-                                    End If
-                                    For z As Integer = 0 To delimitedFields.Length - 1
-                                        WordsSum = WordsSum + delimitedFields(z).Length
-                                    Next
-                                End If
-                            End If
-                        Catch vex As Exception
-                            RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " není platná a bude vyřazena. " & vex.Message & vbCrLf)
-                            RichTextBox1.ScrollToCaret()
-                            Zapis = 1
-                        End Try
-                        ' Lets the form repaint and show log lines while a long file is read.
-                        Application.DoEvents()
-                    End While
-                    ' Example: data lines totalling 120 characters with "120" in the control row
-                    ' keep their rows. Without a control row the expected total stays 0, so any
-                    ' file with content is rolled back.
-                    If WordsSum <> WordsSumFiles Then
-                        table.RejectChanges()      'Žádný v načteném souboru se neuložil z důvodu pochybnosti o kvalitě souboru
-                        SouborZmenen += 1
-                        RichTextBox1.AppendText(WordsSum & vbCrLf & WordsSumFiles & vbCrLf)
-                        RichTextBox1.AppendText("Soubor " & DataFile & " byl pozměněn nebo pochází z jiné verze. Žádné věty z tohoto souboru nebyly načteny." & " " & vbCrLf & vbCrLf)
-                        RichTextBox1.ScrollToCaret()
-                    End If
-                End Using
+                NactiSoubor(DataFile, FileDialog)
             Next
 
             ' Without a value from Vety.csv, Stanice falls back to the current local time as a
@@ -499,19 +400,7 @@ Partial Public Class Form1
                 RichTextBox1.AppendText("Hotovo, bylo nalezeno " & table.Rows.Count.ToString & " vět." & vbCrLf & vbCrLf)
                 RichTextBox1.AppendText("Doporučuji aktivovat funkci HLEDAT VĚTY VE VŠECH ZDROJÍCH." & vbCrLf & "Aktivujete ji tlačítkem HLEDAT VĚTY." & vbCrLf & vbCrLf)
                 RichTextBox1.ScrollToCaret()
-                'Pro tabulku Lower a její uživatelský formulář se odstraní sloupec Status a seřadí se podle data poslední editace
-                lower = view.ToTable(False, "Cas", "Overeno", "Kurz", "Dovednost", "Typ", "Anglicky", "Cesky")
-
-                lower.Columns("Cas").DataType = Type.GetType("System.DateTime")           'Zbavení se stringového datového typu pro vyhledávání
-                lower.DefaultView.Sort = "Cas DESC"                                    'Nově vytvořená view se seřadí podle sloupce time
-                ' Copying the sorted DefaultView gives a table whose rows are physically in
-                ' newest-first order.
-                lower = lower.DefaultView.ToTable                                      'Nově vytvořená view se zkopíruje na DataTable Lower
-                ' Only lower's text is lowercased. table keeps the original casing.
-                For Each row As DataRow In lower.Rows
-                    row("Anglicky") = row("Anglicky").ToString.ToLower
-                    row("Cesky") = row("Cesky").ToString.ToLower
-                Next
+                VytvorLower()
 
                 If SouborZmenen > 0 Then
                     RichTextBox1.AppendText("Některý soubor s větami byl vynechán. Aktivuji funkci HLEDAT VĚTY pro stažení globálních dat." & vbCrLf & vbCrLf)
@@ -539,6 +428,277 @@ Partial Public Class Form1
         End Try
 
 
+    End Sub
+
+
+    ' Reads one Vety*.csv file into table. A file whose character total differs from its control row
+    ' is rolled back as a whole; bad lines are rejected.
+    Private Sub NactiSoubor(DataFile As String, FileDialog As String)
+        Dim WordsSum As Long
+        Dim WordsSumFiles As Long
+        ' Both totals restart for every file, so one file's checksum never mixes with
+        ' another's.
+        WordsSum = 0 : WordsSumFiles = 0
+        ' Commits the rows of the previous file that passed. A later RejectChanges can
+        ' then undo only the current file's rows.
+        table.AcceptChanges()      'Commit předchozího načteného souboru
+        'Tady se načítají věty
+        Using vFILE As New Microsoft.VisualBasic.FileIO.TextFieldParser(DataFile, System.Text.Encoding.GetEncoding("Windows-1250"))
+            vFILE.TextFieldType = FileIO.FieldType.Delimited
+            ' Whitespace is not trimmed, so the character totals include surrounding
+            ' spaces. The values stored at the row copy are trimmed.
+            vFILE.TrimWhiteSpace = False
+            vFILE.SetDelimiters(";")
+            ' The first record is read and discarded as a header. A file holding only a
+            ' header yields totals of 0 and 0 and passes with no rows.
+            Dim delimitedFields() As String = vFILE.ReadFields()
+            While Not (vFILE.EndOfData)
+                Try
+                    delimitedFields = vFILE.ReadFields()
+                    'Hlídání počtu polí : 
+                    If delimitedFields.Length <> table.Columns.Count Then
+                        RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " má nesprávný počet polí a bude vyřazena." & vbCrLf)
+                        RichTextBox1.ScrollToCaret()
+                        Zapis = 1
+                        For z As Integer = 0 To delimitedFields.Length - 1
+                            WordsSum = WordsSum + delimitedFields(z).Length
+                        Next
+                    ElseIf delimitedFields(5).Contains("Za hodinu se opět zapn") Or delimitedFields(5).Contains("They will be back in 1 hour.") Or delimitedFields(6).Contains("Za hodinu se opět zapn") Or delimitedFields(6).Contains("They will be back in 1 hour.") Then
+                        RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " není korektní větou kurzu a bude vyřazena." & vbCrLf)
+                        RichTextBox1.ScrollToCaret()
+                        Zapis = 1
+                        For z As Integer = 0 To delimitedFields.Length - 1
+                            WordsSum = WordsSum + delimitedFields(z).Length
+                        Next
+                    Else
+                        ' For these Typ prompts, Overeno becomes "0" before the row is
+                        ' stored and before lengths are summed. A field of "12" therefore
+                        ' contributes 1 character, not 2.
+                        If delimitedFields(4) = "Napište v ceštine" Or delimitedFields(4) = "Napište v anglictine" Or delimitedFields(4) = "Preložte" Or
+                        delimitedFields(4) = "Reknete tuto vetu" Or delimitedFields(4) = "Vyberte chybející slovo" Or delimitedFields(4) = "Seradte slova, která slyšíte" Then
+                            delimitedFields(1) = 0
+                        End If
+
+                        row = table.NewRow()
+                        For i As Integer = 0 To delimitedFields.Length - 1
+                            row(i) = delimitedFields(i).Trim
+                        Next
+                        ' The row whose Cas text equals "11.11.2222 11:11:11.11" is the
+                        ' control row. It is never stored and never counted; field 5 holds
+                        ' the expected character total.
+                        If String.Format("{0:dd.MM.yyyy HH:mm:ss.ff}", delimitedFields(0)) = "11.11.2222 11:11:11.11" Then
+                            ' Val gives 0 for non-numeric text, so a malformed total
+                            ' causes a mismatch unless the file's counted total is also 0.
+                            WordsSumFiles = Val(delimitedFields(5))
+                            ' When the first two characters of Typ differ from verze, the
+                            ' expected total is replaced by 666. The file then passes only
+                            ' if its counted total happens to equal that number.
+                            If delimitedFields(4).Trim.Substring(0, 2) <> verze.Substring(0, 2) Then WordsSumFiles = 666
+                            ' Only the file named exactly Vety.csv (the pattern without
+                            ' its asterisk) supplies Stanice, uzivatel and the CheckBox1
+                            ' flag "-1".
+                            If Path.GetFileName(DataFile) = FileDialog.Replace("*", "") Then
+                                Stanice = delimitedFields(6)
+                                If delimitedFields(2).Trim <> "" And delimitedFields(2).Trim <> "Config" Then uzivatel = delimitedFields(2)
+                                If delimitedFields(1) = "-1" Then CheckBox1.Checked = True
+                            End If
+                        Else
+                            ' The first row seen with a given timestamp wins, across all
+                            ' files. Later duplicates are skipped but still counted in the
+                            ' total. Apostrophes are doubled so the filter string stays
+                            ' valid.
+                            If table.Select("Cas = '" & delimitedFields(0).Replace("'", "''") & "'").Length = 0 Then
+                                table.Rows.Add(row)
+                            End If
+                            For z As Integer = 0 To delimitedFields.Length - 1
+                                WordsSum = WordsSum + delimitedFields(z).Length
+                            Next
+                        End If
+                    End If
+                Catch vex As Exception
+                    RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " není platná a bude vyřazena. " & vex.Message & vbCrLf)
+                    RichTextBox1.ScrollToCaret()
+                    Zapis = 1
+                End Try
+                ' Lets the form repaint and show log lines while a long file is read.
+                Application.DoEvents()
+            End While
+            ' Example: data lines totalling 120 characters with "120" in the control row
+            ' keep their rows. Without a control row the expected total stays 0, so any
+            ' file with content is rolled back.
+            If WordsSum <> WordsSumFiles Then
+                table.RejectChanges()      'Žádný v načteném souboru se neuložil z důvodu pochybnosti o kvalitě souboru
+                SouborZmenen += 1
+                RichTextBox1.AppendText(WordsSum & vbCrLf & WordsSumFiles & vbCrLf)
+                RichTextBox1.AppendText("Soubor " & DataFile & " byl pozměněn nebo pochází z jiné verze. Žádné věty z tohoto souboru nebyly načteny." & " " & vbCrLf & vbCrLf)
+                RichTextBox1.ScrollToCaret()
+            End If
+        End Using
+    End Sub
+
+    ' Builds lower, the lowercased copy of table sorted newest first, in which sentences are looked up.
+    Private Sub VytvorLower()
+        'Pro tabulku Lower a její uživatelský formulář se odstraní sloupec Status a seřadí se podle data poslední editace
+        lower = view.ToTable(False, "Cas", "Overeno", "Kurz", "Dovednost", "Typ", "Anglicky", "Cesky")
+
+        lower.Columns("Cas").DataType = Type.GetType("System.DateTime")           'Zbavení se stringového datového typu pro vyhledávání
+        lower.DefaultView.Sort = "Cas DESC"                                    'Nově vytvořená view se seřadí podle sloupce time
+        ' Copying the sorted DefaultView gives a table whose rows are physically in
+        ' newest-first order.
+        lower = lower.DefaultView.ToTable                                      'Nově vytvořená view se zkopíruje na DataTable Lower
+        ' Only lower's text is lowercased. table keeps the original casing.
+        For Each row As DataRow In lower.Rows
+            row("Anglicky") = row("Anglicky").ToString.ToLower
+            row("Cesky") = row("Cesky").ToString.ToLower
+        Next
+    End Sub
+
+
+    ''' <summary>
+    ''' The start: the data folder, the sentence tables, the selector definitions, the voice and
+    ''' reading-mode lists, Chrome on the site's start page, the timers that run by themselves and
+    ''' the greeting, spoken through ComboBox1's voice choice and Timer3.
+    ''' </summary>
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Inicializace = True
+        konec = True
+        MujProcID = Process.GetCurrentProcess().Id
+        verze = My.Application.Info.Version.ToString
+        MojeSlozka = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "DuoBooster")
+        Directory.CreateDirectory(MojeSlozka)
+        uzivatel = "No Name"
+        osloveni = " "
+        table = New DataTable("Vety")
+        view = New DataView(table)
+        Dovednosti = New List(Of Object())
+        Alternativy = New List(Of String)
+        OknaProhlizece = New List(Of String)
+        PouzitoBankaHlas = New List(Of String)
+        Nalezeno = {""}
+        NalezenoRep = {""}
+        DuoCerna = Color.FromArgb(19, 31, 36)
+        CornSilk = Color.Cornsilk
+        speaker = New SpeechSynthesizer()
+        For Each hlas As InstalledVoice In speaker.GetInstalledVoices()
+            ComboBox1.Items.Add(hlas.VoiceInfo.Name)
+        Next
+        ComboBox1.Items.Add("Bez hlasu")
+        ComboBox2.Items.AddRange({"Číst zadání", "Se zpožděním", "Nečíst zadání"})
+        ComboBox2.SelectedIndex = 0
+        Try
+            Dim spusteno As Date = Now
+            Dim options As New ChromeOptions()
+            options.AddArguments("--disable-gpu")
+            options.AddArguments("--window-position=" & (Width + 10) & ",0")
+            options.AddArguments("--window-size=1024,768")
+            driver = New ChromeDriver(options)
+            Dim prohlizec = Process.GetProcesses().Where(Function(p) (p.ProcessName = "chrome" Or p.ProcessName = "chromium") AndAlso p.StartTime >= spusteno.AddSeconds(-1)).OrderBy(Function(p) p.StartTime).FirstOrDefault()
+            If prohlizec IsNot Nothing Then BrowserProcID = prohlizec.Id
+            OknaProhlizece = driver.WindowHandles.ToList
+            driver.Navigate().GoToUrl("https://www.duolingo.com/learn")
+        Catch ex As Exception
+            RichTextBox1.AppendText("Došlo k chybě při spouštění prohlížeče Chrome. " & ex.Message & vbCrLf & vbCrLf)
+        End Try
+        VytvorTabulky()
+        NactiDefinice()
+        Timer1.Start()
+        Timer12.Start()
+        Timer14.Start()
+        precti = "Hello" & osloveni & ", my name is Jalravia. How do you do?"
+        speaker.Volume = 99
+        ComboBox1.SelectedIndex = 0
+    End Sub
+
+    ' Reads the CSS selectors from Definice.txt in the data folder ("Name=selector" lines, # comments);
+    ' the copy shipped beside the program is placed there first when the folder has none.
+    Private Sub NactiDefinice()
+        Dim soubor As String = Path.Combine(MojeSlozka, "Definice.txt")
+        If Not File.Exists(soubor) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Definice.txt"), soubor)
+        For Each radka As String In File.ReadAllLines(soubor, Encoding.UTF8)
+            Dim rovnitko As Integer = radka.IndexOf("=")
+            If radka.StartsWith("#") Or rovnitko < 1 Then Continue For
+            Dim pole = GetType(Form1).GetField(radka.Substring(0, rovnitko).Trim, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            If pole IsNot Nothing AndAlso pole.FieldType Is GetType(String) Then pole.SetValue(Me, radka.Substring(rovnitko + 1).Trim)
+        Next
+    End Sub
+
+    ' Writes the whole table in the format VytvorTabulky reads: Windows-1250, ";", the header line,
+    ' the rows and the control row with the flag of CheckBox1, the user, verze, the character total
+    ' counted as VytvorTabulky counts it, and the station.
+    Private Sub ZapisVety(soubor As String)
+        Dim radky As New List(Of String) From {"Cas;Overeno;Kurz;Dovednost;Typ;Anglicky;Cesky"}
+        Dim WordsSum As Long = 0
+        For Each radek As DataRow In table.Rows
+            If radek.RowState = DataRowState.Deleted Then Continue For
+            Dim polozky As String() = {String.Format("{0:dd.MM.yyyy HH:mm:ss.fff tt}", radek("Cas")), radek("Overeno").ToString, radek("Kurz").ToString, radek("Dovednost").ToString, radek("Typ").ToString, radek("Anglicky").ToString, radek("Cesky").ToString}
+            For Each polozka As String In polozky
+                WordsSum += polozka.Length
+            Next
+            radky.Add(String.Join(";", polozky.Select(AddressOf PolozkaCsv)))
+        Next
+        radky.Add(String.Join(";", {"11.11.2222 11:11:11.11", If(CheckBox1.Checked, "-1", "0"), PolozkaCsv(uzivatel), "Config", verze, WordsSum.ToString, Stanice}))
+        File.WriteAllLines(soubor, radky, Encoding.GetEncoding("Windows-1250"))
+    End Sub
+
+    ' A value that starts with a quote or holds a delimiter or a line break is enclosed in quotes.
+    Private Function PolozkaCsv(polozka As String) As String
+        If polozka.StartsWith("""") Or polozka.Contains(";") Or polozka.Contains(vbLf) Or polozka.Contains(vbCr) Then Return """" & polozka.Replace("""", """""") & """"
+        Return polozka
+    End Function
+
+    ' Saves the sentence store to Vety.csv in the data folder; at closing (konecne) a failure is shown
+    ' in a message box, otherwise in the log.
+    Public Sub UlozData(konecne As Boolean)
+        Try
+            ZapisVety(Path.Combine(MojeSlozka, "Vety.csv"))
+            ZpracovanoVet = 0
+        Catch ex As Exception
+            If konecne Then
+                MessageBox.Show("Došlo k chybě při ukládání vět do souboru Vety.csv ." & vbCrLf & ex.Message, "Chyba při ukládání vět.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Else
+                RichTextBox1.AppendText("Došlo k chybě při ukládání vět do souboru Vety.csv . " & ex.Message & vbCrLf)
+                RichTextBox1.ScrollToCaret()
+            End If
+        End Try
+    End Sub
+
+    ' The folder the stations share (My.Settings.SpolecnaSlozka, inside the data folder when relative).
+    Private Function SpolecnaSlozka() As String
+        Dim slozka As String = Path.Combine(MojeSlozka, My.Settings.SpolecnaSlozka)
+        Directory.CreateDirectory(slozka)
+        Return slozka
+    End Function
+
+    ' While sentences from all sources are on, shares this station's data as Vety<Stanice>.csv.
+    Public Sub UlozSpolecnaData()
+        If Not CheckBox1.Checked Then Exit Sub
+        Try
+            ZapisVety(Path.Combine(SpolecnaSlozka(), "Vety" & Stanice & ".csv"))
+        Catch ex As Exception
+            MessageBox.Show("Došlo k chybě při sdílení vět s ostatními stanicemi." & vbCrLf & ex.Message, "Chyba při ukládání vět.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ' "Hledat věty ve všech zdrojích": adds the other stations' Vety*.csv from the shared folder, with
+    ' the same checks as VytvorTabulky, rebuilds lower and prints the summary.
+    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
+        If Inicializace Or Not CheckBox1.Checked Then Exit Sub
+        Try
+            For Each DataFile As String In Directory.GetFiles(SpolecnaSlozka(), "Vety*.csv")
+                If Path.GetFileName(DataFile) <> "Vety" & Stanice & ".csv" Then NactiSoubor(DataFile, "Vety*.csv")
+            Next
+            table.AcceptChanges()
+            RichTextBox1.AppendText("Hotovo, ve všech zdrojích bylo nalezeno " & table.Rows.Count.ToString & " vět." & vbCrLf & vbCrLf)
+            RichTextBox1.ScrollToCaret()
+            VytvorLower()
+        Catch ex As Exception
+            RichTextBox1.AppendText("Došlo k chybě při načítání vět ze všech zdrojů. " & ex.Message & vbCrLf)
+            RichTextBox1.ScrollToCaret()
+        End Try
+        Try
+            AppActivate(BrowserProcID)
+        Catch ex As Exception
+        End Try
     End Sub
 
 End Class

@@ -51,7 +51,7 @@ Partial Public Class Form1
     ''' clicks and could otherwise re-enter this method; each Exit Sub path re-enables it itself,
     ''' since those paths skip the last line.
     ''' </summary>
-    Private Sub MikrofonOnOff(sender As Object, e As EventArgs)
+    Private Sub MikrofonOnOff(sender As Object, e As EventArgs) Handles CheckBox4.CheckedChanged
         CheckBox4.Enabled = False
         RichTextBox1.Focus()
         Try

@@ -28,7 +28,7 @@ Partial Public Class Form1
     ''' so each call reacts only to what changed since the last one, while BeziMikrofon keeps calls
     ''' from overlapping.
     ''' </summary>
-    Private Sub MainMikrofon(sender As Object, e As EventArgs)
+    Private Sub MainMikrofon(sender As Object, e As EventArgs) Handles Timer5.Tick
         ' Guard against re-entry: Application.DoEvents further down can dispatch other queued
         ' events while this call is still running, and a nested call returns here at once instead
         ' of sharing the half-updated state.

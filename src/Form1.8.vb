@@ -37,10 +37,6 @@ Partial Public Class Form1
     Dim AdresaMinule As String
     Dim PosledniDovednost As Integer
 
-    <DllImport("user32.dll", EntryPoint:="GetLastInputInfo")>
-    Public Shared Function GetLastInputInfo(ByRef plii As LASTINPUTINFO) As Boolean
-    End Function
-
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
     Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
@@ -277,7 +273,7 @@ Partial Public Class Form1
     ''' Link_Clicked navigates the main browser to the clicked link and records it in AdresaMinule.
     ''' It then reports the matching skill from Dovednosti, if one exists.
     ''' </summary>
-    Private Sub Link_Clicked(sender As Object, e As LinkClickedEventArgs)
+    Private Sub Link_Clicked(sender As Object, e As LinkClickedEventArgs) Handles RichTextBox1.LinkClicked
         Dim LinkArgs As LinkClickedEventArgs = e
         Try
 
@@ -291,10 +287,10 @@ Partial Public Class Form1
 
             End If
 
-            ' The lookup compares element 3 of each row with QuerCompoBox.tAdresu of the link.
+            ' The lookup compares the URL (element 2) of each skill entry with QuerCompoBox.tAdresu of the link.
             ' Find returns Nothing when no row matches, so no message is printed and
             ' PosledniDovednost stays unchanged.
-            Dim radka As Object() = Dovednosti.Find(Function(r) r(3).ToString() = QuerCompoBox.tAdresu(LinkArgs.LinkText))
+            Dim radka As Object() = Dovednosti.Find(Function(r) r(2).ToString() = QuerCompoBox.tAdresu(LinkArgs.LinkText))
 
             If Not IsNothing(radka) Then
                 ' Padding lines the log up in columns. For example, skill 7 prints as " 7", and
@@ -527,7 +523,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Button1_Click empties Alternativy before showing Form2.
     ''' </summary>
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         Alternativy.Clear()
         Form2.Show()
 

@@ -910,6 +910,19 @@ Public Class Form2
     ''' Clicks the dictation page's mic button, which toggles recording; callers pair calls to
     ''' switch it off and on again.
     ''' </summary>
+    ' Sends TextBox1's line to the chat page (the input in the chat container) and clears the box;
+    ' Odentrovano keeps the cleared box from being sent to the translator.
+    Public Sub Odesli()
+        Try
+            Dim Vstup As ReadOnlyCollection(Of IWebElement) = Chat(0).FindElements(By.CssSelector("input[type='text'], textarea"))
+            If Vstup.Count > 0 Then Vstup(0).SendKeys(TextBox1.Text.Trim() + OpenQA.Selenium.Keys.Enter)
+        Catch ex As Exception
+            RichTextBox1.AppendText(vbNewLine + "Došlo k chybě při odesílání zprávy umělé inteligenci. " + ex.Message + vbNewLine)
+            RichTextBox1.ScrollToCaret()
+        End Try
+        Odentrovano = True
+        TextBox1.Text = ""
+    End Sub
     Public Sub StartStop()
         Try
             Dim Mikrofon As ReadOnlyCollection(Of IWebElement) = driver2.FindElements(By.Id("mic"))
