@@ -17,8 +17,8 @@ Public Module Pomocnik
         New String() {"01.12.2026 10:00:00.000 dop.", "1", "CJ->AJ", "practice", "Napište v angličtině", "Good afternoon.", "Dobrý den."},
         New String() {"01.12.2026 10:00:01.000 dop.", "0", "CJ->AJ", "practice", "Napište v angličtině", "Hello.", "Dobrý den."},
         New String() {"01.12.2026 10:00:02.000 dop.", "1", "CJ->AJ", "practice", "Vyberte správný význam", "The cat is sleeping.", "Kočka spí."},
-        New String() {"01.12.2026 10:00:04.000 dop.", "1", "CJ->AJ", "3", "Units", "Pozdravy", "https://www.duolingo.com/lesson/unit/3/level/1"},
-        New String() {"01.12.2026 10:00:05.000 dop.", "1", "CJ->AJ", "12", "Units", "Rodina", "https://www.duolingo.com/lesson/unit/12/level/2"}}
+        New String() {"01.12.2026 10:00:04.000 dop.", "1", "CJ->AJ", "1", "Units", "Pozdravy", "https://www.duolingo.com/lesson/unit/1/level/1"},
+        New String() {"01.12.2026 10:00:05.000 dop.", "1", "CJ->AJ", "2", "Units", "Rodina", "https://www.duolingo.com/lesson/unit/2/level/3"}}
 
     ' Writes a Vety file with its control row; soucet replaces the character total when it is given.
     Public Sub ZapisVety(soubor As String, radky As IEnumerable(Of String()), Optional uzivatel As String = "Tester", Optional stanice As String = "STANICE1", Optional soucet As Long = -1)
@@ -36,8 +36,12 @@ Public Module Pomocnik
         ZapisVety(Path.Combine(Slozka, "Vety.csv"), If(radky, ZakladniVety))
     End Sub
 
-    ' Starts the main form as the program does: its default instance is shown and its Load runs.
+    ' Starts the main form as the program does: the application's settings, then the default instance of the
+    ' form shown, which runs its Load.
+    Private Aplikace As DuoBooster.My.MyApplication
+
     Public Function Spust() As DuoBooster.Form1
+        If Aplikace Is Nothing Then Aplikace = New DuoBooster.My.MyApplication()
         Dim f = DuoBooster.My.MyProject.Forms.Form1
         f.Show()
         Cekej(Function() False, 1)
@@ -82,4 +86,28 @@ Public Module Pomocnik
     Public Function Volej(o As Object, nazev As String, ParamArray argumenty As Object()) As Object
         Return o.GetType().GetMethod(nazev, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, argumenty)
     End Function
+End Module
+
+Public Module Stranka
+    Public Const Odpoved As String = "[data-test='challenge-translate-input']"
+    Public Const Zkontrolovat As String = "[data-test='player-check']"
+    Public Const Pokracovat As String = "[data-test='player-continue']"
+
+    ' Opens the stand-in lesson at exercise n (from 0) and waits until a pass of Main has read its prompt.
+    Public Sub OtevriLekci(f As DuoBooster.Form1, n As Integer, Optional adresa As String = "https://www.duolingo.com/lesson")
+        Prohlizec(f).Navigate().GoToUrl(adresa & "?n=" & n)
+        Cekej(Function() Prohlizec(f).FindElements(By.CssSelector("[data-test='challenge-header']")).Count > 0)
+        Dim zadani = CStr(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return cv.zadani"))
+        Cekej(Function() CStr(Pole(f, "VetaZadaniPosledni")) = zadani)
+    End Sub
+
+    Public Function Prvek(f As DuoBooster.Form1, selektor As String) As IWebElement
+        Return Prohlizec(f).FindElement(By.CssSelector(selektor))
+    End Function
+
+    ' Keywords are typed into the log box as a user does; Timer12 reads them.
+    Public Sub NapisDoLogu(f As DuoBooster.Form1, text As String)
+        f.RichTextBox1.AppendText(text & vbLf)
+        Cekej(Function() False, 1)
+    End Sub
 End Module

@@ -1,0 +1,87 @@
+Imports OpenQA.Selenium
+
+Public Class LessonScanTests
+    <Fact>
+    Public Sub ExerciseAnsweredByHandIsLoggedWithItsAlternativesAndStoredOnce()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            Dim tabulka = CType(Pole(f, "table"), DataTable)
+            Dim pred = tabulka.Rows.Count
+            OtevriLekci(f, 0)
+            Prvek(f, Odpoved).SendKeys("Good day.")
+            Prvek(f, Zkontrolovat).Click()
+            Assert.True(Cekej(Function() f.RichTextBox1.Text.Contains("Good day.")))
+            Cekej(Function() False, 3)
+            Assert.Contains("Dobrý den.", f.RichTextBox1.Text)
+            Assert.Contains("Good afternoon.", f.RichTextBox1.Text)
+            Assert.Contains("Hello.", f.RichTextBox1.Text)
+            Assert.Contains("(přidáno)", f.RichTextBox1.Text)
+            Assert.EndsWith("Nalezena 1 alternativa.", f.Text)
+            Assert.Equal(pred + 2, tabulka.Rows.Count)
+            Assert.Single(tabulka.Select("Anglicky = 'Good day.' and Cesky = 'Dobrý den.'"))
+            Assert.Single(CType(Pole(f, "lower"), DataTable).Select("Anglicky = 'good day.' and Cesky = 'dobrý den.'"))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WrongAnswerStoresTheCorrectSolutionWithoutAnAlternative()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            OtevriLekci(f, 2)
+            Prvek(f, Odpoved).SendKeys("Mám sestru.")
+            Prvek(f, Zkontrolovat).Click()
+            Assert.True(Cekej(Function() f.RichTextBox1.Text.Contains("Mám bratra.")))
+            Dim tabulka = CType(Pole(f, "table"), DataTable)
+            Assert.Single(tabulka.Select("Anglicky = 'I have a brother.' and Cesky = 'Mám bratra.' and Overeno = '1'"))
+            Assert.Empty(tabulka.Select("Cesky = 'Mám sestru.'"))
+            Assert.Equal(0, Pole(f, "PridanoVet"))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BrutusTypesTheStoredAnswerAndClicksTheStoredChoice()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            NapisDoLogu(f, "brutus")
+            OtevriLekci(f, 0)
+            Assert.True(Cekej(Function() Prvek(f, Odpoved).Text = "Good afternoon."))
+            OtevriLekci(f, 1)
+            Assert.True(Cekej(Function() CStr(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return vybrano")) = "The cat is sleeping."))
+            Assert.True(Cekej(Function() f.RichTextBox1.Text.Contains("The cat is sleeping.")))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HledejNonstopAnnouncesTheSearchAndTheFoundSentence()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            NapisDoLogu(f, "hledejnonstop Kočka spí" & vbLf & "autocontinue")
+            OtevriLekci(f, 0)
+            Assert.True(Cekej(Function() f.RichTextBox1.Text.Contains("Hledám větu: Kočka spí")))
+            Assert.True(Cekej(Function() f.precti = "Wow! I have found it!"))
+            Assert.Equal("Kočka spí.", Prvek(f, "[data-test='challenge-choice-prompt']").Text)
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+End Class
+
+Public Class LessonUrlFilterTests
+    <Fact>
+    Public Sub MatchesTheSkillOfTheLessonReadingLegendaryAsLevel()
+        Dim filtr As New DuoBooster.LessonUrlFilter("unit/2/level/3")
+        Assert.True(filtr.MatchesLessonUrl({2, "Rodina", "https://www.duolingo.com/lesson/unit/2/legendary/3"}))
+        Assert.False(filtr.MatchesLessonUrl({12, "Jídlo", "https://www.duolingo.com/lesson/unit/12/level/3"}))
+        Assert.False(New DuoBooster.LessonUrlFilter("").MatchesLessonUrl({2, "Rodina", "https://www.duolingo.com/lesson/unit/2/level/3"}))
+    End Sub
+End Class
