@@ -411,7 +411,7 @@ Partial Public Class Form1
             ' Inicializace is cleared before the toggle, so the CheckBox1 handler sees loading as
             ' finished.
             Inicializace = 0
-            If CheckBox1.Checked = 1 Then
+            If CheckBox1.Checked Then
                 ' Switching off and then on raises CheckedChanged even when the box was already
                 ' checked.
                 CheckBox1.Checked = 0 : CheckBox1.Checked = 1

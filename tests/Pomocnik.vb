@@ -20,12 +20,13 @@ Public Module Pomocnik
         New String() {"01.12.2026 10:00:04.000 dop.", "1", "CJ->AJ", "1", "Units", "Pozdravy", "https://www.duolingo.com/lesson/unit/1/level/1"},
         New String() {"01.12.2026 10:00:05.000 dop.", "1", "CJ->AJ", "2", "Units", "Rodina", "https://www.duolingo.com/lesson/unit/2/level/3"}}
 
-    ' Writes a Vety file with its control row; soucet replaces the character total when it is given.
-    Public Sub ZapisVety(soubor As String, radky As IEnumerable(Of String()), Optional uzivatel As String = "Tester", Optional stanice As String = "STANICE1", Optional soucet As Long = -1)
+    ' Writes a Vety file with its control row; soucet replaces the character total when it is given, zdroje sets
+    ' the flag of sentences from all sources.
+    Public Sub ZapisVety(soubor As String, radky As IEnumerable(Of String()), Optional uzivatel As String = "Tester", Optional stanice As String = "STANICE1", Optional soucet As Long = -1, Optional zdroje As Boolean = False)
         If soucet < 0 Then soucet = radky.Sum(Function(r) r.Sum(Function(p) CLng(p.Length)))
         Dim text As New List(Of String) From {"Cas;Overeno;Kurz;Dovednost;Typ;Anglicky;Cesky"}
         text.AddRange(radky.Select(Function(r) String.Join(";", r)))
-        text.Add(String.Join(";", {"11.11.2222 11:11:11.11", "0", uzivatel, "Config", "1.0.0.0", soucet.ToString, stanice}))
+        text.Add(String.Join(";", {"11.11.2222 11:11:11.11", If(zdroje, "-1", "0"), uzivatel, "Config", "1.0.0.0", soucet.ToString, stanice}))
         Directory.CreateDirectory(Path.GetDirectoryName(soubor))
         File.WriteAllLines(soubor, text, Encoding.GetEncoding("Windows-1250"))
     End Sub
