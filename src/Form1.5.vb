@@ -586,13 +586,14 @@ Partial Public Class Form1
         ComboBox2.Items.AddRange({"Číst zadání", "Se zpožděním", "Nečíst zadání"})
         ComboBox2.SelectedIndex = 0
         Try
-            Dim spusteno As Date = Now
+            Dim bezici = Process.GetProcesses().Select(Function(p) p.Id).ToList()
             Dim options As New ChromeOptions()
             options.AddArguments("--disable-gpu")
             options.AddArguments("--window-position=" & (Width + 10) & ",0")
             options.AddArguments("--window-size=1024,768")
             driver = New ChromeDriver(options)
-            Dim prohlizec = Process.GetProcesses().Where(Function(p) (p.ProcessName = "chrome" Or p.ProcessName = "chromium") AndAlso p.StartTime >= spusteno.AddSeconds(-1)).OrderBy(Function(p) p.StartTime).FirstOrDefault()
+            ' The browser is the first Chrome process that was not running before the driver started it.
+            Dim prohlizec = Process.GetProcesses().Where(Function(p) (p.ProcessName = "chrome" Or p.ProcessName = "chromium") AndAlso Not bezici.Contains(p.Id)).OrderBy(Function(p) p.Id).FirstOrDefault()
             If prohlizec IsNot Nothing Then BrowserProcID = prohlizec.Id
             OknaProhlizece = driver.WindowHandles.ToList
             driver.Navigate().GoToUrl("https://www.duolingo.com/learn")

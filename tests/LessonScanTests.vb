@@ -34,9 +34,9 @@ Public Class LessonScanTests
             OtevriLekci(f, 2)
             Prvek(f, Odpoved).SendKeys("Mám sestru.")
             Prvek(f, Zkontrolovat).Click()
-            Assert.True(Cekej(Function() f.RichTextBox1.Text.Contains("Mám bratra.")))
+            Assert.True(Cekej(Function() f.RichTextBox1.Text.Contains("Mám bratra a sestru.")))
             Dim tabulka = CType(Pole(f, "table"), DataTable)
-            Assert.Single(tabulka.Select("Anglicky = 'I have a brother.' and Cesky = 'Mám bratra.' and Overeno = '1'"))
+            Assert.Single(tabulka.Select("Anglicky = 'I have a brother and a sister.' and Cesky = 'Mám bratra a sestru.' and Overeno = '1'"))
             Assert.Empty(tabulka.Select("Cesky = 'Mám sestru.'"))
             Assert.Equal(0, Pole(f, "PridanoVet"))
         Finally

@@ -76,6 +76,20 @@ Public Module Pomocnik
         Return podminka()
     End Function
 
+    ' What espeak-ng was asked to say since the last call (tests/hlas/espeak-ng records it).
+    Public Function Vyslovene() As String
+        Dim soubor = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "hlas.log")
+        If Not File.Exists(soubor) Then Return ""
+        Dim text = File.ReadAllText(soubor)
+        File.Delete(soubor)
+        Return text
+    End Function
+
+    ' Raises a control's event as Windows Forms does, through its protected On... method.
+    Public Sub Vyvolej(ovladac As Object, metoda As String, argumenty As EventArgs)
+        ovladac.GetType().GetMethod(metoda, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {argumenty.GetType()}, Nothing).Invoke(ovladac, {argumenty})
+    End Sub
+
     Public Function Pole(o As Object, nazev As String) As Object
         Return o.GetType().GetField(nazev, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o)
     End Function
@@ -99,7 +113,7 @@ Public Module Stranka
         Prohlizec(f).Navigate().GoToUrl(adresa & "?n=" & n)
         Cekej(Function() Prohlizec(f).FindElements(By.CssSelector("[data-test='challenge-header']")).Count > 0)
         Dim zadani = CStr(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return cv.zadani"))
-        Cekej(Function() CStr(Pole(f, "VetaZadaniPosledni")) = zadani)
+        Assert.True(Cekej(Function() CStr(Pole(f, "VetaZadaniPosledni")) = zadani), "Main did not read the prompt " & zadani)
     End Sub
 
     Public Function Prvek(f As DuoBooster.Form1, selektor As String) As IWebElement
