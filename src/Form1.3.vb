@@ -1661,7 +1661,8 @@ konecSub:
     ''' <summary>
     ''' Watches the page for a new state through a cheap signature of it (address and visible
     ''' text). On a change, or when prvni has been cleared after a failure, it raises AktivniThread
-    ''' so that a running pass gives way, and starts Timer2 for a new pass of Main.
+    ''' so that a running pass gives way, and starts Timer2 for a new pass of Main; it waits until Main
+    ''' starts it again.
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
@@ -1669,6 +1670,7 @@ konecSub:
             If stav <> StavStranky Or prvni = "" Then
                 StavStranky = stav
                 AktivniThread += 1
+                Timer1.Stop()
                 Timer2.Start()
             End If
         Catch ex As Exception

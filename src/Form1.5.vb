@@ -593,7 +593,7 @@ Partial Public Class Form1
             options.AddArguments("--window-size=1024,768")
             driver = New ChromeDriver(options)
             ' The browser is the first Chrome process that was not running before the driver started it.
-            Dim prohlizec = Process.GetProcesses().Where(Function(p) (p.ProcessName = "chrome" Or p.ProcessName = "chromium") AndAlso Not bezici.Contains(p.Id)).OrderBy(Function(p) p.Id).FirstOrDefault()
+            Dim prohlizec = Process.GetProcessesByName("chrome").Concat(Process.GetProcessesByName("chromium")).Where(Function(p) Not bezici.Contains(p.Id)).OrderBy(Function(p) p.Id).FirstOrDefault()
             If prohlizec IsNot Nothing Then BrowserProcID = prohlizec.Id
             OknaProhlizece = driver.WindowHandles.ToList
             driver.Navigate().GoToUrl("https://www.duolingo.com/learn")

@@ -113,7 +113,7 @@ Public Module Stranka
         Prohlizec(f).Navigate().GoToUrl(adresa & "?n=" & n)
         Cekej(Function() Prohlizec(f).FindElements(By.CssSelector("[data-test='challenge-header']")).Count > 0)
         Dim zadani = CStr(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return cv.zadani"))
-        Assert.True(Cekej(Function() CStr(Pole(f, "VetaZadaniPosledni")) = zadani), "Main did not read the prompt " & zadani)
+        Assert.True(Cekej(Function() CStr(Pole(f, "VetaZadaniPosledni")) = zadani), "Main did not read the prompt " & zadani & ": prvni=" & CStr(Pole(f, "prvni")) & ", AktivniThread=" & CStr(Pole(f, "AktivniThread")) & ", Timer1=" & f.Timer1.Enabled & ", Timer2=" & f.Timer2.Enabled & ", log=" & f.RichTextBox1.Text)
     End Sub
 
     Public Function Prvek(f As DuoBooster.Form1, selektor As String) As IWebElement
