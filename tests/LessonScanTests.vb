@@ -85,3 +85,25 @@ Public Class LessonUrlFilterTests
         Assert.False(New DuoBooster.LessonUrlFilter("").MatchesLessonUrl({2, "Rodina", "https://www.duolingo.com/lesson/unit/2/level/3"}))
     End Sub
 End Class
+
+Public Class AutocontinueTests
+    ' Timer11 clicks the microphone of a speaking exercise only when no input came since Main armed it
+    ' (GetLastInputInfo through the user32 stand-in); xdotool makes input on the X server.
+    <Fact>
+    Public Sub SpeakingExerciseMicrophoneIsClickedOnlyWithoutInputInBetween()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            NapisDoLogu(f, "autocontinuefull")
+            Dim tlacitko = Function() Prohlizec(f).FindElement(By.CssSelector("[data-test='challenge-speak-button']")).Text
+            OtevriLekci(f, 6)
+            Process.Start("xdotool", "mousemove --sync 10 10").WaitForExit()
+            Cekej(Function() False, 3)
+            Assert.Equal("Mikrofon", tlacitko())
+            OtevriLekci(f, 6, "https://www.duolingo.com/practice")
+            Assert.True(Cekej(Function() tlacitko() = "Poslouchám…", 5))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+End Class
