@@ -164,6 +164,7 @@ Public Class Form2
             Next
             If MitsukuProcID = 0 Then
                 RichTextBox1.AppendText("Nepodařilo se navázat spojení s umělou inteligencí, možná je zaneprázdněna. Zkuste to znovu za pár minut.")
+                Form1.Timer1.Start()
                 Exit Sub
             End If
 
