@@ -1659,14 +1659,22 @@ konecSub:
         If Ladeni = True Then NactiDefinice()
     End Sub
     ''' <summary>
-    ''' Watches the page for a new state through a cheap signature of it (address and visible
-    ''' text). On a change, or when prvni has been cleared after a failure, it raises AktivniThread
+    ''' Watches the page for a new reading of the exercise through a signature of what Main reads:
+    ''' the address, the texts of the title, prompt, solution and blank-field elements, and the
+    ''' answer field only while the accepted banner is shown. The word bank, the answer field being
+    ''' typed into and the banner headings are left out, so the program's own clicks and typing start
+    ''' no pass. On a change, or when prvni has been cleared after a failure, it raises AktivniThread
     ''' so that a running pass gives way, and starts Timer2 for a new pass of Main; it waits until Main
     ''' starts it again.
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
-            Dim stav As String = driver.ExecuteJavaScript(Of String)("return location.href + '\n' + (document.body ? document.body.innerText : '');")
+            Dim stav As String = driver.ExecuteJavaScript(Of String)(
+                "var t = function (s) { return Array.prototype.map.call(document.querySelectorAll(s), function (e) { return e.innerText; }).join('\n'); };" &
+                "return location.href + '\n' + Array.prototype.slice.call(arguments, 2).map(t).join('\n') + '\n' + (document.querySelector(arguments[0]) ? t(arguments[1]) : '');",
+                OdpovedSpravneUplne, TextovePoleSOdpovedi, NazevCviceni, ZadaniProVyberoveCviceni, ZadaniProDoplnovaniSlova, ZadaniProDoplnovaniSlova2,
+                ZadaniObycejne, ZadaniObycejneStare, ZadaniObycejneStareCs, ZadaniDokonceteRozhovor, ZadaniDoplnteUdaj, ZadaniPrecteteSi,
+                OdpovedSpravneAlternativa, OdpovedChybaText, TextovePoleDoplnovaci)
             If stav <> StavStranky Or prvni = "" Then
                 StavStranky = stav
                 AktivniThread += 1

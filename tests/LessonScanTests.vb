@@ -60,6 +60,37 @@ Public Class LessonScanTests
         End Try
     End Sub
 
+    ' The program's own tile clicks are no new reading, so the pass that clicked them goes on to check and continue.
+    <Fact>
+    Public Sub BrutusAutocontinueChecksAndContinuesAKnownWordBankExercise()
+        NovaSlozka(ZakladniVety.Append(New String() {"01.12.2026 10:00:03.000 dop.", "1", "CJ->AJ", "practice", "Napište v angličtině", "My brother and my sister are going to the cinema tonight.", "Můj bratr a moje sestra jdou dnes večer do kina."}))
+        Dim f = Spust()
+        Try
+            NapisDoLogu(f, "brutus autocontinue")
+            OtevriLekci(f, 3)
+            Assert.True(Cekej(Function() CLng(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return n")) = 4, 30))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+
+    ' The accepted banner's heading does not change what Main reads, so the blank exercise is logged and stored once.
+    <Fact>
+    Public Sub BlankExerciseAnsweredRightIsLoggedAndStoredOnce()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            OtevriLekci(f, 5)
+            Prvek(f, "[data-test='challenge-text-input'] input").SendKeys("drink")
+            Prvek(f, Zkontrolovat).Click()
+            Cekej(Function() False, 8)
+            Assert.Single(System.Text.RegularExpressions.Regex.Matches(f.RichTextBox1.Text, "I drink water\."))
+            Assert.Single(CType(Pole(f, "table"), DataTable).Select("Anglicky = 'I drink water.' and Cesky = 'Piju vodu.'"))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub HledejNonstopAnnouncesTheSearchAndTheFoundSentence()
         NovaSlozka()
