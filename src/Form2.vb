@@ -907,10 +907,6 @@ Public Class Form2
         End Try
         BeziMikrofon = False
     End Sub
-    ''' <summary>
-    ''' Clicks the dictation page's mic button, which toggles recording; callers pair calls to
-    ''' switch it off and on again.
-    ''' </summary>
     ' Sends TextBox1's line to the chat page (the input in the chat container) and clears the box;
     ' Odentrovano keeps the cleared box from being sent to the translator.
     Public Sub Odesli()
@@ -924,6 +920,10 @@ Public Class Form2
         Odentrovano = True
         TextBox1.Text = ""
     End Sub
+    ''' <summary>
+    ''' Clicks the dictation page's mic button, which toggles recording; callers pair calls to
+    ''' switch it off and on again.
+    ''' </summary>
     Public Sub StartStop()
         Try
             Dim Mikrofon As ReadOnlyCollection(Of IWebElement) = driver2.FindElements(By.Id("mic"))
