@@ -42,7 +42,7 @@ Public Class SpeechTests
             f.TrackBar1.Value = 5
             Vyvolej(f.TrackBar1, "OnScroll", EventArgs.Empty)
             f.CheckBox3.Checked = True
-            Assert.True(Cekej(Function() Vyslovene().Contains("-s 112 -a 200 -- Hello - Tester - , - my - name - is - Alicia. - How - do - you - do?"), 5))
+            Assert.True(Cekej(Function() Vyslovene().Contains("-s 146 -a 200 -- Hello - Tester - , - my - name - is - Alicia. - How - do - you - do?"), 5))
             f.ComboBox1.SelectedItem = "Bez hlasu"
             Vyvolej(f.TrackBar1, "OnClick", EventArgs.Empty)
             Cekej(Function() False, 2)

@@ -80,7 +80,8 @@ Namespace System.Speech.Synthesis
         ' Rate -10..10 maps onto 80..370 words a minute around espeak-ng's 175; Volume 0..100 onto amplitude 0..200.
         Private Function Arguments(text As String) As String
             Dim voiceName = "en-us" & If(Voice Is Nothing, "", "+" & Voice.VariantFile)
-            Dim speed = CInt(175 * Math.Pow(1.16, Math.Max(-10, Math.Min(10, Rate))))
+            Dim r = Math.Max(-10, Math.Min(10, Rate))
+            Dim speed = CInt(175 + r * If(r < 0, 9.5, 19.5))
             Return "-v " & voiceName & " -s " & speed & " -a " & Math.Max(0, Math.Min(100, Volume)) * 2 & " -- """ & text.Replace("""", "'") & """"
         End Function
 
