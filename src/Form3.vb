@@ -142,11 +142,12 @@ Public Class Form3
             ' Add column.
             dt5.Columns.Add(dtc)
 
-            ' DataGridView1 binds to dt4's DefaultView, so this sort puts the two highest daily
-            ' records in rows 0 and 1, which the record checks below rely on. Compute ignores the
-            ' sort on dt3.
+            ' DataGridView1 binds to dt4's DefaultView, and dt5 is copied in its sorted order below,
+            ' so the two highest daily records and the two highest totals stand in rows 0 and 1,
+            ' which the record checks below rely on. Compute ignores the sort on dt3.
             dt3.DefaultView.Sort = "Score DESC"
             dt4.DefaultView.Sort = "Score DESC"
+            dt5.DefaultView.Sort = "Score DESC"
 
             'updatovat data se kterými se vůbec nepracuje.
             Form1.table.AcceptChanges()
@@ -207,8 +208,8 @@ Public Class Form3
                 dt5.Rows.Add(drow)
             Next
 
-            ' The totals view has no sort, so rows show in insertion order and the Celkem row
-            ' added next stays last. Its value sums every user's total.
+            ' The totals are copied in their sorted order and the sort is then dropped, so the
+            ' Celkem row added next stays last. Its value sums every user's total.
             dt5 = dt5.DefaultView.ToTable
             dt5.DefaultView.Sort = Nothing
             If dt5.Rows.Count > 0 Then
@@ -363,7 +364,7 @@ Public Class Form3
         ' 
         ' just use another color for the text forecolor 
         ' 
-        Dim b As New SolidBrush(Color.Black)
+        Dim b As Brush = Brushes.Black
         ' 
         ' and draw the row number (in the RowPostPaint event 
         ' the e.RowBounds are just about correct even if the 

@@ -90,7 +90,8 @@ Public Class StoreTests
             Dim celkem = skore.DataGridView2.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Borec").Value & "=" & r.Cells(1).Value).ToList()
             Assert.Equal("Tester=9", den(0))
             Assert.Equal("Anna=7", den(1))
-            Assert.Equal({"Anna=7", "Tester=12", "Celkem=19"}, celkem)
+            Assert.Equal({"Tester=12", "Anna=7", "Celkem=19"}, celkem)
+            Assert.StartsWith("FANTASTICKÉ ! Držíte denní i celkový rekord!", skore.Label1.Text)
             f.konec = False
             skore.Close()
             Assert.True(f.konec)
