@@ -208,9 +208,9 @@ Public Class Form2
                 reinit = False
                 driver1.Navigate.GoToUrl("https://www.pandorabots.com/mitsuku/")
             End If
-            ' Polls up to 50,000,000 times for app-container; if it never appears, Chat(0) below
+            ' Polls up to 10,000 times for app-container; if it never appears, Chat(0) below
             ' throws and the Catch reports the error.
-            For d = 1 To 50000000
+            For d = 1 To 10000
                 Chat = driver1.FindElements(By.Id("app-container"))
                 System.Windows.Forms.Application.DoEvents()
                 If Chat.Count > 0 Then Exit For
@@ -283,6 +283,7 @@ Public Class Form2
                 RichTextBox1.ScrollToCaret()
             Catch ex2 As Exception
             End Try
+            Form1.Timer1.Start()
         End Try
     End Sub
 
@@ -305,9 +306,10 @@ Public Class Form2
             If PosledniBot = -1 Then
                 Me.Activate()
                 TextBox1.Focus()
-                ' Baseline: bubbles already present now are treated as seen. Since the same count
-                ' is read again below, this tick shows nothing new.
+                ' Baseline: bubbles already present now are treated as seen. Since the same counts
+                ' are read again below, this tick shows nothing new.
                 PosledniBot = Chat(0).FindElements(By.CssSelector("[class='pb-chat-bubble pb-chat-bubble__bot']")).Count - 1
+                PosledniUser = Chat(0).FindElements(By.CssSelector("[class='pb-chat-bubble pb-chat-bubble__user']")).Count - 1
 
             End If
 
@@ -323,7 +325,9 @@ Public Class Form2
             Dim Bot As ReadOnlyCollection(Of IWebElement) = Chat(0).FindElements(By.CssSelector("[class='pb-chat-bubble pb-chat-bubble__bot']"))
             Dim Off As Integer = 0
 
-            If Bot.Count - 1 > PosledniBot Then
+            ' A new bubble is taken only once VyslovOdpoved has finished the previous reply and
+            ' cleared Odpoved; until then it waits for a later tick.
+            If Bot.Count - 1 > PosledniBot And Odpoved = "" Then
                 PosledniBot = Bot.Count - 1
                 ' Walks back over up to 5 trailing bubbles containing "***" or "account" to find
                 ' the last real reply. Example: if the last two bubbles are an account notice and
@@ -337,8 +341,7 @@ Public Class Form2
                 If Bot(PosledniBot).Text.ToLower.Contains("please set up an account") Then
                     reinit = True
                 End If
-                ' Busy-waits, pumping messages, until VyslovOdpoved has finished the previous
-                ' reply and cleared Odpoved.
+                ' Odpoved is empty here (see above), so this loop passes at once.
                 While Odpoved <> ""
                     System.Windows.Forms.Application.DoEvents()
                 End While
@@ -351,7 +354,7 @@ Public Class Form2
                     Odpoved = Bot(PosledniBot - Off).Text.TrimStart("."c).Replace(".", ". ").Replace("  ", " ")
                 End If
                 ' Pro delší texty delší odstup
-                If PosledniHistory > 0 Then Timer2.Interval = History(PosledniHistory).Length * 10 + 1000
+                If PosledniHistory > -1 Then Timer2.Interval = History(PosledniHistory).Length * 10 + 1000
                 Timer2.Start()
             End If
             ' Runs on every tick while a reply is pending, so the translator keeps receiving the
@@ -471,6 +474,7 @@ Public Class Form2
             ' Stores the line, moves the cursor past it, hands off to Odesli and clears the
             ' dictation page.
             PosledniHistory += 1
+            If PosledniHistory > History.GetUpperBound(0) Then ReDim Preserve History(PosledniHistory * 2)
             History(PosledniHistory) = TextBox1.Text
             Ukazatel = PosledniHistory + 1
             Odesli()
@@ -556,8 +560,8 @@ Public Class Form2
                 For d = 1 To 10000
                     System.Windows.Forms.Application.DoEvents()
                 Next
-                ' Clicks the first two elements whose language code is en, pausing briefly after
-                ' each.
+                ' Clicks the first two elements whose language code is en (the only one, if there is
+                ' one), pausing briefly after each.
                 Dim Tlacitka2 As ReadOnlyCollection(Of IWebElement) = driver4.FindElements(By.CssSelector("[data-language-code='en']"))
                 For d = 1 To 1000
                     Tlacitka2 = driver4.FindElements(By.CssSelector("[data-language-code='en']"))
@@ -569,7 +573,7 @@ Public Class Form2
                     If Tlacitka2.Count > 0 Then Exit For
                 Next
                 If Tlacitka2.Count > 0 Then
-                    For d = 0 To 1
+                    For d = 0 To Math.Min(1, Tlacitka2.Count - 1)
                         driver4.ExecuteJavaScript("arguments[0].click();", Tlacitka2(d))
                         System.Windows.Forms.Application.DoEvents()
                         System.Windows.Forms.Application.DoEvents()
@@ -877,6 +881,7 @@ Public Class Form2
                 ' over.
                 If CitacBezezmeny >= TrackBar1.Value * 2 Then
                     PosledniHistory += 1
+                    If PosledniHistory > History.GetUpperBound(0) Then ReDim Preserve History(PosledniHistory * 2)
                     History(PosledniHistory) = TextBox1.Text
                     Ukazatel = PosledniHistory + 1
                     Odesli()
@@ -982,8 +987,9 @@ Public Class Form2
         Timer9.Start()
     End Sub
     ''' <summary>
-    ''' Checks for the pulsing recording element. If it is missing, Timer8 is started again, so the
-    ''' mic is toggled and rechecked every 200 ms until recording shows as active.
+    ''' Checks for the pulsing recording element. If it is missing while the mic is checked and no
+    ''' reply is being spoken, Timer8 is started again, so the mic is toggled and rechecked every
+    ''' 200 ms until recording shows as active.
     ''' </summary>
     Private Sub RestartMic3(sender As Object, e As EventArgs) Handles Timer9.Tick
         Timer9.Stop()
@@ -997,7 +1003,7 @@ Public Class Form2
             If Mikrofon.Count > 0 Then
                 Dim JeStopka As ReadOnlyCollection(Of IWebElement) = driver2.FindElements(By.CssSelector("[class='wave effect-pulse']"))
 
-                If JeStopka.Count = 0 Then
+                If JeStopka.Count = 0 And CheckBox1.Checked And Not Form1.Mluvi Then
                     Timer8.Start()
                     Exit Sub
                 End If
@@ -1017,7 +1023,7 @@ Public Class Form2
         Try
             If CheckBox1.Checked = True Then
                 Dim MluvimNa As ReadOnlyCollection(Of IWebElement) = driver2.FindElements(By.CssSelector("[class='p_edit dir_LTR']"))
-                For d = 1 To 50000000
+                For d = 1 To 10000
                     MluvimNa = driver2.FindElements(By.CssSelector("[class='p_edit dir_LTR']"))
                     System.Windows.Forms.Application.DoEvents()
                     If MluvimNa.Count > 0 Then Exit For
