@@ -305,8 +305,8 @@ Partial Public Class Form1
     Public Sub ZkontrolujAPokracuj(zkontroluj As Boolean)
         Dim Akce As ReadOnlyCollection(Of OpenQA.Selenium.IWebElement)
         If zkontroluj Then
-            ' Akce is queried once and not re-queried inside the loop below. If it is non-empty
-            ' the loop exits on its first pass; otherwise it only pumps messages 10000 times.
+            ' Akce is queried again on each pass of the loop below, up to 10000 passes, so a
+            ' button that is not rendered yet is still found once it shows.
             Akce = driver.FindElements(OpenQA.Selenium.By.CssSelector(TlacitkoZkontrolujZelene))
         Else
             Akce = driver.FindElements(OpenQA.Selenium.By.CssSelector(TlacitkoPreskocit))
@@ -316,6 +316,7 @@ Partial Public Class Form1
             If Akce.Count > 0 Then
                 Exit For
             End If
+            Akce = driver.FindElements(OpenQA.Selenium.By.CssSelector(If(zkontroluj, TlacitkoZkontrolujZelene, TlacitkoPreskocit)))
         Next
         If Akce.Count > 0 Then
             For i As Integer = 1 To 1000
@@ -434,6 +435,8 @@ Partial Public Class Form1
                     Application.DoEvents()
                     Application.DoEvents()
                 Next
+                ' The buttons are queried again every 100000 passes, so a page that renders them
+                ' late is still read.
                 Akce = driver.FindElements(OpenQA.Selenium.By.CssSelector(TlacitkoZiskat))
                 For CtiMss As Integer = 1 To 1000000
                     Application.DoEvents()
@@ -443,6 +446,7 @@ Partial Public Class Form1
                     Application.DoEvents()
                     Application.DoEvents()
                     If Akce.Count > 0 Then Exit For
+                    If CtiMss Mod 100000 = 0 Then Akce = driver.FindElements(OpenQA.Selenium.By.CssSelector(TlacitkoZiskat))
                 Next
                 ' Clicks every button whose text contains "200", with a pause before each one.
                 ' Several matches mean several clicks.
@@ -462,6 +466,7 @@ Partial Public Class Form1
                     For CtiMss As Integer = 1 To 1000000
                         Application.DoEvents()
                         If Akce.Count > 0 Then Exit For
+                        If CtiMss Mod 100000 = 0 Then Akce = driver.FindElements(OpenQA.Selenium.By.CssSelector(TlacitkoStartSMerenim))
                     Next
                     For i As Integer = 0 To Akce.Count - 1
                         For d As Integer = 1 To 100000
@@ -575,9 +580,9 @@ Partial Public Class Form1
                 Timer3.Start()
             End If
             AppActivate(BrowserProcID)
-            VyberBezi = False
         Catch ex As Exception
         End Try
+        VyberBezi = False
     End Sub
 
     Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles TrackBar1.Scroll

@@ -119,8 +119,11 @@ Partial Public Class Form1
                     DuomePrepnuto = False
                     driver.SwitchTo().Window(window)
                     ' A freshly opened window reports about:blank until it starts loading. This
-                    ' loop keeps pumping UI messages until the real address appears.
-                    While driver.Url = "about:blank"
+                    ' loop keeps pumping UI messages until the real address appears, for up to
+                    ' 1000 rounds, so a tab that stays blank is passed over.
+                    Dim kolo As Integer = 0
+                    While driver.Url = "about:blank" And kolo < 1000
+                        kolo += 1
                         For i = 1 To 50
                             Application.DoEvents()
                             Application.DoEvents()
@@ -545,15 +548,14 @@ Partial Public Class Form1
                                     kandidat2 = ZkratDopln(TextBox3.Text.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Trim, False)
                                 End If
 
-                                ' Only the first earlier-clicked tile text found in the dictation
-                                ' is replaced, and only once, with "***". This stops that spoken
-                                ' word from matching the same tile again.
+                                ' Each earlier-clicked tile text is replaced as a whole word, and
+                                ' only once, with "***". This stops that spoken word from matching
+                                ' the same tile again, while a word spoken twice keeps its second
+                                ' occurrence for a second tile.
                                 For Each result In PouzitoBankaHlas
-                                    If kandidat2.Contains(result) Then
-
-                                        Dim r As New Regex(result)
+                                    Dim r As New Regex("(?<!\S)" & Regex.Escape(result) & "(?!\S)")
+                                    If r.IsMatch(kandidat2) Then
                                         kandidat2 = r.Replace(kandidat2, "***", 1)
-                                        Exit For
                                     End If
                                 Next
                                 ' Padding with spaces on both sides lets whole-word matches be

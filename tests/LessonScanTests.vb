@@ -69,6 +69,9 @@ Public Class LessonScanTests
             NapisDoLogu(f, "brutus autocontinue")
             OtevriLekci(f, 3)
             Assert.True(Cekej(Function() CLng(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return n")) = 4, 30))
+            ' A check button that shows only after the answer is typed is still clicked.
+            Prohlizec(f).Navigate().GoToUrl("https://www.duolingo.com/lesson?n=0&po=4000")
+            Assert.True(Cekej(Function() CLng(CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("return n")) >= 1, 40))
         Finally
             Ukonci(f)
         End Try

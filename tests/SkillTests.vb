@@ -62,11 +62,33 @@ Public Class SkillTests
         End Try
     End Sub
 
+    ' The tiles are clicked in the spoken order, one a tick; a word spoken twice is clicked twice. Main arms the
+    ' tile clicks only while dictation runs, which stops at its window search under Mono, so the test arms them.
+    <Fact>
+    Public Sub VoiceAnswerClicksTheWordBankTilesInTheSpokenOrder()
+        NovaSlozka()
+        Dim f = Spust()
+        Try
+            OtevriLekci(f, 0)
+            Dim js = CType(Prohlizec(f), IJavaScriptExecutor)
+            js.ExecuteScript("seznam.push({typ: 'Doplňte chybějící slova', druh: 'banka', zadani: 'Vidím kočku a netopýra.', odpoved: 'I see a cat and a bat.', dlazdice: ['bat', 'a', 'cat', 'I', 'and', 'see', 'a']}); n = seznam.length - 1; ukaz()")
+            Assert.True(Cekej(Function() CStr(Pole(f, "VetaZadaniPosledni")) = "Vidím kočku a netopýra."))
+            Nastav(f, "OklikejBankuHlas", True)
+            f.TextBox3.Text = "I see a cat and a bat."
+            Cekej(Function() CStr(js.ExecuteScript("return odpovedUzivatele()")).Split(" "c).Length = 7, 20)
+            Assert.Equal("I see a cat and a bat", js.ExecuteScript("return odpovedUzivatele()"))
+        Finally
+            Ukonci(f)
+        End Try
+    End Sub
+
     <Fact, Trait("Cas", "faketime")>
     Public Sub StreakFreezeIsBoughtAtFourAndVerifiedOnTheNextDay()
         NovaSlozka()
         Dim f = Spust()
         Try
+            ' The shop renders its item late, as a slowly loading page does.
+            CType(Prohlizec(f), IJavaScriptExecutor).ExecuteScript("localStorage.setItem('po', 1500)")
             Vyvolej(f.Timer14, "OnTick", EventArgs.Empty)
             If DateTime.Now.Hour <> 4 Then
                 Assert.DoesNotContain("zmrazení", f.RichTextBox1.Text)
