@@ -516,6 +516,8 @@ Partial Public Class Form1
                         End If
                     End If
                 Catch vex As Exception
+                    ' A line the reader cannot parse is named by its own first field.
+                    If TypeOf vex Is FileIO.MalformedLineException Then delimitedFields = vFILE.ErrorLine.Split(";"c)
                     RichTextBox1.AppendText("Řádka " & delimitedFields(0) & " není platná a bude vyřazena. " & vex.Message & vbCrLf)
                     RichTextBox1.ScrollToCaret()
                     Zapis = 1

@@ -234,14 +234,15 @@ Partial Public Class Form1
                         If VstupPrevod.Contains("traveller") Then PoleNahrazeni += " traveler"
 
 
-                        VstupPrevod = Replace(VstupPrevod, "  ", " ").Trim
+                        VstupPrevod = System.Text.RegularExpressions.Regex.Replace(VstupPrevod, " {2,}", " ").Trim
 
-                        ' Words are compared by their first 7 characters only, padded with spaces:
+                        ' Words are stripped of the punctuation that the expected words lose below
+                        ' and compared by their first 7 characters only, padded with spaces:
                         ' "a" becomes "a" plus six spaces and "favorite" becomes "favorit", so
                         ' longer words sharing a 7-letter start compare equal.
                         Dim PoleHodnot() = VstupPrevod.Split(" ")
                         For i = 0 To PoleHodnot.Count - 1
-                            PoleHodnot(i) = PoleHodnot(i).PadRight(7, " ").Substring(0, 7)
+                            PoleHodnot(i) = PoleHodnot(i).Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").PadRight(7, " ").Substring(0, 7)
                         Next
                         ' The second word list holds every accumulated preview word plus the pool
                         ' words, in the same 7-character form, and is only used for the 777
@@ -402,10 +403,11 @@ Partial Public Class Form1
                             If pole(Vybrano, i) > -1 Then
                                 PovolitSlovo = True
                             Else
-                                For i2 = i + 1 To i + ZvysDoPreskoceni 'kontrola z větší rezervou než jen o jedno  
-                                    ' Each matching later word in the window uses one skip, so one
-                                    ' missing word can consume several, and once JePreskoceno
-                                    ' exceeds tolerancePocet no further gaps are bridged.
+                                For i2 = i + 1 To Math.Min(i + ZvysDoPreskoceni, SlovaNalezeno(Vybrano).Count - 1) 'kontrola z větší rezervou než jen o jedno  
+                                    ' The window ends at the sentence's last word. Each matching
+                                    ' later word in it uses one skip, so one missing word can
+                                    ' consume several, and once JePreskoceno exceeds tolerancePocet
+                                    ' no further gaps are bridged.
                                     If pole(Vybrano, i2) > -1 And JePreskoceno <= tolerancePocet(Vybrano) And PoleHodnot.Count - 1 >= i2 Then 'slovo se našlo někde dále, mám ho povolit i když je vynechané slovo
                                         PovolitSlovo = True
                                         JePreskoceno += 1

@@ -409,10 +409,10 @@ Partial Public Class Form1
                     ' accepted.
                     If uzivatel.ToLower = "no name" Or (uzivatel <> puvair And KontrolaDuplicity.Count > 0) Then
 10:
-                        ' Answering Yes adopts the existing row's stored spelling. Answering No
-                        ' asks for another name and jumps back here until the new one no longer
-                        ' conflicts.
-                        If MessageBox.Show("Jméno " & uzivatel & " již existuje. Jedná se o vaší přezdívku z minulé instalace nebo z jiného počítače? " & vbNewLine, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                        ' Answering Yes adopts the existing row's stored spelling. Answering No,
+                        ' or Yes when no Score row has the name, asks for another name and jumps
+                        ' back here until the new one no longer conflicts.
+                        If MessageBox.Show("Jméno " & uzivatel & " již existuje. Jedná se o vaší přezdívku z minulé instalace nebo z jiného počítače? " & vbNewLine, Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes AndAlso KontrolaDuplicity.Count > 0 Then
                             uzivatel = KontrolaDuplicity(0)("Anglicky")
                         Else
                             pomocny = InputBox("Zvolte tedy prosím jiné jméno. " & vbNewLine, Me.Text, uzivatel)

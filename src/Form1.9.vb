@@ -266,8 +266,8 @@ Partial Public Class Form1
         If Vstup.Contains("stomach ache") Then DoplnekSelectors2 += " stomachache"
 
         If Vstup.Contains("grandmother") Then DoplnekSelectors2 += " grandma"
-        If Vstup.Contains("co-workers") Then DoplnekSelectors2 += " coworkers"
-        If Vstup.Contains("co-worker") Then DoplnekSelectors2 += " coworker"
+        If Vstup.Contains("co workers") Then DoplnekSelectors2 += " coworkers"
+        If Vstup.Contains("co worker") Then DoplnekSelectors2 += " coworker"
         If Vstup.Contains("leveled of") Then DoplnekSelectors2 += " leveled off"
         If Vstup.Contains("leveling of") Then DoplnekSelectors2 += " leveling off"
         If Vstup.Contains("base") Then DoplnekSelectors2 += " vase"
@@ -321,7 +321,7 @@ Partial Public Class Form1
         If Vstup.Contains("we'll") Then DoplnekSelectors2 += " " & SlovoPuvodni
 
         '-----------------------------------------------------------------------------------------ODEsLÁNÍ
-        Vstup = Replace(Vstup, "  ", " ").Trim
+        Vstup = System.Text.RegularExpressions.Regex.Replace(Vstup, " {2,}", " ").Trim
 
         ' Logging happens here, after cleanup, so the box shows exactly the returned text.
         If Ladeni Then
