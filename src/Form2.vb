@@ -49,7 +49,8 @@ Public Class Form2
     Dim PosledniBot As Integer = -1
     Dim PosledniUser As Integer = -1
     ''' <summary>
-    ''' Sent lines, indexes 0 to 1000; PosledniHistory is the last filled index and -1 means empty.
+    ''' Sent lines, indexes 0 to 1000 at first and grown when full; PosledniHistory is the last filled
+    ''' index and -1 means empty.
     ''' </summary>
     Dim History(1000) As String
     Dim PosledniHistory As Integer = -1
@@ -376,7 +377,7 @@ Public Class Form2
     ''' Prints the queued reply with every line indented by five spaces, then passes it to Form1
     ''' through precti and Mluvi and waits until Form1.Mluvi turns False. The dictation page's mic
     ''' button is clicked before and after the wait, so it is toggled twice around it. Clearing
-    ''' Odpoved last releases the wait loop in Main.
+    ''' Odpoved last lets Main take the next bot bubble.
     ''' </summary>
     Private Sub VyslovOdpoved(sender As Object, e As EventArgs) Handles Timer2.Tick
         Timer2.Stop()

@@ -153,7 +153,7 @@ Public Class Form3
             Form1.table.AcceptChanges()
             ' AcceptChanges first marks every row Unchanged, so the Unchanged filter here also
             ' takes rows added or edited earlier in the session. The sort on Anglicky fixes the
-            ' order in which users first appear, which is the order of the totals grid.
+            ' order in which users first appear, which decides between equal totals.
             dv = New DataView(Form1.table, "Kurz = 'Score' and Cesky > '0%' and Cesky < '9A'", "Anglicky", DataViewRowState.Unchanged)
             ' With no score rows, nothing is built and the window closes at once.
             If dv.Count = 0 Then
