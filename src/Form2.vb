@@ -342,10 +342,6 @@ Public Class Form2
                 If Bot(PosledniBot).Text.ToLower.Contains("please set up an account") Then
                     reinit = True
                 End If
-                ' Odpoved is empty here (see above), so this loop passes at once.
-                While Odpoved <> ""
-                    System.Windows.Forms.Application.DoEvents()
-                End While
                 ' When the newest bubble contains "www", dots are left untouched so a dotted
                 ' address is not split; otherwise ". " is inserted after every dot and double
                 ' spaces are collapsed.
