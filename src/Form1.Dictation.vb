@@ -1,7 +1,6 @@
 Imports OpenQA.Selenium
 Imports OpenQA.Selenium.Firefox
 Imports OpenQA.Selenium.Edge
-Imports OpenQA.Selenium.PhantomJS
 Imports OpenQA.Selenium.IE
 Imports OpenQA.Selenium.Interactions
 Imports OpenQA.Selenium.Internal

@@ -1,16 +1,12 @@
 #Disable Warning BC42016 ' Implicitní konverze typu BIGINT na REAL.
-#Disable Warning BC42016 ' Implicitní konverze typu BIGINT na REAL.
-Imports Microsoft.Office.Interop
 Imports OpenQA.Selenium
 Imports OpenQA.Selenium.Firefox
 Imports OpenQA.Selenium.Support.UI
-Imports System.Speech.Recognition
 Imports System.Speech.Synthesis
 Imports System.Xml.XPath
 Imports System.Threading
 Imports System.Drawing.Bitmap
 Imports System.Data.SqlClient
-Imports System.Data.SQLite
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
