@@ -274,23 +274,22 @@ Partial Public Class Form1
     ''' It then reports the matching skill from Dovednosti, if one exists.
     ''' </summary>
     Private Sub Link_Clicked(sender As Object, e As LinkClickedEventArgs) Handles RichTextBox1.LinkClicked
-        Dim LinkArgs As LinkClickedEventArgs = e
         Try
 
-            driver.Navigate().GoToUrl(LinkArgs.LinkText)
+            driver.Navigate().GoToUrl(e.LinkText)
 
-            AdresaMinule = LinkArgs.LinkText
+            AdresaMinule = e.LinkText
 
-            If LinkArgs.LinkText.Contains("/practice") Then
-                RichTextBox1.AppendText(vbNewLine & vbNewLine & LinkArgs.LinkText & vbNewLine)
+            If e.LinkText.Contains("/practice") Then
+                RichTextBox1.AppendText(vbNewLine & vbNewLine & e.LinkText & vbNewLine)
                 RichTextBox1.ScrollToCaret()
 
             End If
 
-            ' The lookup compares the URL (element 2) of each skill entry with QuerCompoBox.tAdresu of the link.
+            ' The lookup compares the URL (element 2) of each skill entry with OdkazDovednosti.NaAdresu of the link.
             ' Find returns Nothing when no row matches, so no message is printed and
             ' PosledniDovednost stays unchanged.
-            Dim radka As Object() = Dovednosti.Find(Function(r) r(2).ToString() = QuerCompoBox.tAdresu(LinkArgs.LinkText))
+            Dim radka As Object() = Dovednosti.Find(Function(r) r(2).ToString() = OdkazDovednosti.NaAdresu(e.LinkText))
 
             If Not IsNothing(radka) Then
                 ' Padding lines the log up in columns. For example, skill 7 prints as " 7", and
