@@ -15,7 +15,7 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Returns the normalized sentence followed by space-separated variant tokens collected in
-    ''' DoplnekSelectors2. Steps run in a fixed order: optional contraction, spelling fixes, ordinal
+    ''' Doplnky. Steps run in a fixed order: optional contraction, spelling fixes, ordinal
     ''' and digit handling, units, extra variants, then space cleanup. For example, "i am 12" with
     ''' zkracuj True becomes " i'm 12 ", then " i'm  twelve ". The variants " 12" and " i am" are
     ''' collected along the way, so the result is "i'm twelve 12 i am".
@@ -23,7 +23,7 @@ Partial Public Class Form1
     Function ZkratDopln(Vstup As String, zkracuj As Boolean) As String
         ' Collects the alternative words and phrases that are added after the normalized sentence;
         ' it starts empty, so a sentence with no triggers is returned alone.
-        Dim DoplnekSelectors2 As String = ""
+        Dim Doplnky As String = ""
 
         ' Keeps the unpadded, unmodified input so it can be appended as a variant when a
         ' contraction was produced.
@@ -96,14 +96,14 @@ Partial Public Class Form1
         Vstup = Replace(Vstup, "-", " ")
 
         '-----------------------------------------------------------------------------------------sloupec pomlček
-        If Vstup.Contains(" 12th ") Then DoplnekSelectors2 += " 12th"
-        If Vstup.Contains(" 15th ") Then DoplnekSelectors2 += " 15th"
-        If Vstup.Contains(" 16th ") Then DoplnekSelectors2 += " 16th"
-        If Vstup.Contains(" 17th ") Then DoplnekSelectors2 += " 17th"
-        If Vstup.Contains(" 18th ") Then DoplnekSelectors2 += " 18th"
-        If Vstup.Contains(" 19th ") Then DoplnekSelectors2 += " 19th"
-        If Vstup.Contains(" 20th ") Then DoplnekSelectors2 += " 20th"
-        If Vstup.Contains(" 21st ") Then DoplnekSelectors2 += " 21st"
+        If Vstup.Contains(" 12th ") Then Doplnky += " 12th"
+        If Vstup.Contains(" 15th ") Then Doplnky += " 15th"
+        If Vstup.Contains(" 16th ") Then Doplnky += " 16th"
+        If Vstup.Contains(" 17th ") Then Doplnky += " 17th"
+        If Vstup.Contains(" 18th ") Then Doplnky += " 18th"
+        If Vstup.Contains(" 19th ") Then Doplnky += " 19th"
+        If Vstup.Contains(" 20th ") Then Doplnky += " 20th"
+        If Vstup.Contains(" 21st ") Then Doplnky += " 21st"
 
         ' "12th", "20th" and "21st" are replaced before "1st" and "2nd". Otherwise "21st" would
         ' match "1st" and become "2first".
@@ -126,51 +126,51 @@ Partial Public Class Form1
         ' A four-digit run also satisfies the three-digit check below, so "1990" adds both "
         ' thousand" and " hundred and". Cisla then stays False, and the digits are left in place.
         If Regex.IsMatch(Vstup, "[0-9][0-9][0-9][0-9]") Then
-            DoplnekSelectors2 += " thousand"
+            Doplnky += " thousand"
             Cisla = False
         End If
         If Regex.IsMatch(Vstup, "[0-9][0-9][0-9]") Then
-            DoplnekSelectors2 += " hundred and"
+            Doplnky += " hundred and"
             Cisla = False
         End If
 
         ' These patterns match a digit pair anywhere, including inside longer numbers. For
         ' example, "1990" also adds " ninety" through the 9[0-9] pattern.
-        If Regex.IsMatch(Vstup, "2[0-9]") Then DoplnekSelectors2 += " twenty"
-        If Regex.IsMatch(Vstup, "3[0-9]") Then DoplnekSelectors2 += " thirty"
-        If Regex.IsMatch(Vstup, "4[0-9]") Then DoplnekSelectors2 += " forty"
-        If Regex.IsMatch(Vstup, "5[0-9]") Then DoplnekSelectors2 += " fifty"
-        If Regex.IsMatch(Vstup, "6[0-9]") Then DoplnekSelectors2 += " sixty"
-        If Regex.IsMatch(Vstup, "7[0-9]") Then DoplnekSelectors2 += " seventy"
-        If Regex.IsMatch(Vstup, "8[0-9]") Then DoplnekSelectors2 += " eighty"
-        If Regex.IsMatch(Vstup, "9[0-9]") Then DoplnekSelectors2 += " ninety"
+        If Regex.IsMatch(Vstup, "2[0-9]") Then Doplnky += " twenty"
+        If Regex.IsMatch(Vstup, "3[0-9]") Then Doplnky += " thirty"
+        If Regex.IsMatch(Vstup, "4[0-9]") Then Doplnky += " forty"
+        If Regex.IsMatch(Vstup, "5[0-9]") Then Doplnky += " fifty"
+        If Regex.IsMatch(Vstup, "6[0-9]") Then Doplnky += " sixty"
+        If Regex.IsMatch(Vstup, "7[0-9]") Then Doplnky += " seventy"
+        If Regex.IsMatch(Vstup, "8[0-9]") Then Doplnky += " eighty"
+        If Regex.IsMatch(Vstup, "9[0-9]") Then Doplnky += " ninety"
 
         ' Digits are spelled out only when no number of three or more digits was found.
         If Cisla Then
 
             ' Only standalone numbers between spaces are recorded as digit variants, before they
             ' are rewritten.
-            If Vstup.Contains(" 0 ") Then DoplnekSelectors2 += " 0"
-            If Vstup.Contains(" 1 ") Then DoplnekSelectors2 += " 1"
-            If Vstup.Contains(" 2 ") Then DoplnekSelectors2 += " 2"
-            If Vstup.Contains(" 3 ") Then DoplnekSelectors2 += " 3"
-            If Vstup.Contains(" 4 ") Then DoplnekSelectors2 += " 4"
-            If Vstup.Contains(" 5 ") Then DoplnekSelectors2 += " 5"
-            If Vstup.Contains(" 6 ") Then DoplnekSelectors2 += " 6"
-            If Vstup.Contains(" 7 ") Then DoplnekSelectors2 += " 7"
-            If Vstup.Contains(" 8 ") Then DoplnekSelectors2 += " 8"
-            If Vstup.Contains(" 9 ") Then DoplnekSelectors2 += " 9"
+            If Vstup.Contains(" 0 ") Then Doplnky += " 0"
+            If Vstup.Contains(" 1 ") Then Doplnky += " 1"
+            If Vstup.Contains(" 2 ") Then Doplnky += " 2"
+            If Vstup.Contains(" 3 ") Then Doplnky += " 3"
+            If Vstup.Contains(" 4 ") Then Doplnky += " 4"
+            If Vstup.Contains(" 5 ") Then Doplnky += " 5"
+            If Vstup.Contains(" 6 ") Then Doplnky += " 6"
+            If Vstup.Contains(" 7 ") Then Doplnky += " 7"
+            If Vstup.Contains(" 8 ") Then Doplnky += " 8"
+            If Vstup.Contains(" 9 ") Then Doplnky += " 9"
 
-            If Vstup.Contains(" 10 ") Then DoplnekSelectors2 += " 10"
-            If Vstup.Contains(" 11 ") Then DoplnekSelectors2 += " 11"
-            If Vstup.Contains(" 12 ") Then DoplnekSelectors2 += " 12"
-            If Vstup.Contains(" 13 ") Then DoplnekSelectors2 += " 13"
-            If Vstup.Contains(" 14 ") Then DoplnekSelectors2 += " 14"
-            If Vstup.Contains(" 15 ") Then DoplnekSelectors2 += " 15"
-            If Vstup.Contains(" 16 ") Then DoplnekSelectors2 += " 16"
-            If Vstup.Contains(" 17 ") Then DoplnekSelectors2 += " 17"
-            If Vstup.Contains(" 18 ") Then DoplnekSelectors2 += " 18"
-            If Vstup.Contains(" 19 ") Then DoplnekSelectors2 += " 19"
+            If Vstup.Contains(" 10 ") Then Doplnky += " 10"
+            If Vstup.Contains(" 11 ") Then Doplnky += " 11"
+            If Vstup.Contains(" 12 ") Then Doplnky += " 12"
+            If Vstup.Contains(" 13 ") Then Doplnky += " 13"
+            If Vstup.Contains(" 14 ") Then Doplnky += " 14"
+            If Vstup.Contains(" 15 ") Then Doplnky += " 15"
+            If Vstup.Contains(" 16 ") Then Doplnky += " 16"
+            If Vstup.Contains(" 17 ") Then Doplnky += " 17"
+            If Vstup.Contains(" 18 ") Then Doplnky += " 18"
+            If Vstup.Contains(" 19 ") Then Doplnky += " 19"
 
             ' Ten to nineteen are replaced before single digits, so "15" becomes "fifteen" rather
             ' than "one five". Each word gets a leading space so it separates from attached text.
@@ -215,123 +215,123 @@ Partial Public Class Form1
         Vstup = Replace(Vstup, ":", " a quarter to half past ")
 
         '-----------------------------------------------------------------------------------------sloupec hláskových poplatků
-        If Vstup.Contains(" to ") Then DoplnekSelectors2 += " two"
+        If Vstup.Contains(" to ") Then Doplnky += " two"
 
         ' Singular nouns add their plural form as an extra accepted word.
-        If Vstup.Contains(" man ") Then DoplnekSelectors2 += " men"
-        If Vstup.Contains(" woman ") Then DoplnekSelectors2 += " women"
+        If Vstup.Contains(" man ") Then Doplnky += " men"
+        If Vstup.Contains(" woman ") Then Doplnky += " women"
 
         ' British and American spellings add each other, so either one in the answer yields both.
-        If Vstup.Contains("theatre") Then DoplnekSelectors2 += " theater"
-        If Vstup.Contains("theater") Then DoplnekSelectors2 += " theatre"
-        If Vstup.Contains("oclock") Then DoplnekSelectors2 += " o'clock"
+        If Vstup.Contains("theatre") Then Doplnky += " theater"
+        If Vstup.Contains("theater") Then Doplnky += " theatre"
+        If Vstup.Contains("oclock") Then Doplnky += " o'clock"
 
-        If Vstup.Contains("checks") Then DoplnekSelectors2 += " czechs"
+        If Vstup.Contains("checks") Then Doplnky += " czechs"
 
-        If Vstup.Contains("jewellery") Then DoplnekSelectors2 += " jewelry"
-        If Vstup.Contains("cell phone") Then DoplnekSelectors2 += " cellphone"
-        If Vstup.Contains("everyday") Then DoplnekSelectors2 += " every day"
-        If Vstup.Contains("traveller") Then DoplnekSelectors2 += " traveler"
-        If Vstup.Contains("travelling") Then DoplnekSelectors2 += " traveling"
-        If Vstup.Contains("cancelled") Then DoplnekSelectors2 += " canceled"
-        If Vstup.Contains("neighbour") Then DoplnekSelectors2 += " neighbor"
-        If Vstup.Contains("neighbours") Then DoplnekSelectors2 += " neighbors"
-        If Vstup.Contains("desert") Then DoplnekSelectors2 += " dessert"
-        If Vstup.Contains("scarred") Then DoplnekSelectors2 += " scared"
-        If Vstup.Contains("politician") Then DoplnekSelectors2 += " politican"
+        If Vstup.Contains("jewellery") Then Doplnky += " jewelry"
+        If Vstup.Contains("cell phone") Then Doplnky += " cellphone"
+        If Vstup.Contains("everyday") Then Doplnky += " every day"
+        If Vstup.Contains("traveller") Then Doplnky += " traveler"
+        If Vstup.Contains("travelling") Then Doplnky += " traveling"
+        If Vstup.Contains("cancelled") Then Doplnky += " canceled"
+        If Vstup.Contains("neighbour") Then Doplnky += " neighbor"
+        If Vstup.Contains("neighbours") Then Doplnky += " neighbors"
+        If Vstup.Contains("desert") Then Doplnky += " dessert"
+        If Vstup.Contains("scarred") Then Doplnky += " scared"
+        If Vstup.Contains("politician") Then Doplnky += " politican"
 
-        If Vstup.Contains("cafe") Then DoplnekSelectors2 += " café"
-        If Vstup.Contains("cafes") Then DoplnekSelectors2 += " cafés"
+        If Vstup.Contains("cafe") Then Doplnky += " café"
+        If Vstup.Contains("cafes") Then Doplnky += " cafés"
 
-        If Vstup.Contains("advice") Then DoplnekSelectors2 += " advise"
-        If Vstup.Contains("would have") Then DoplnekSelectors2 += " would've"
+        If Vstup.Contains("advice") Then Doplnky += " advise"
+        If Vstup.Contains("would have") Then Doplnky += " would've"
 
-        If Vstup.Contains("rocket") Then DoplnekSelectors2 += " racket"
-        If Vstup.Contains("rockets") Then DoplnekSelectors2 += " rackets"
+        If Vstup.Contains("rocket") Then Doplnky += " racket"
+        If Vstup.Contains("rockets") Then Doplnky += " rackets"
 
-        If Vstup.Contains("checkup") Then DoplnekSelectors2 += " check up"
-        If Vstup.Contains("checkups") Then DoplnekSelectors2 += " check ups"
-        If Vstup.Contains("seat belt") Then DoplnekSelectors2 += " seatbelt"
-        If Vstup.Contains("seat belts") Then DoplnekSelectors2 += " seatbelts"
+        If Vstup.Contains("checkup") Then Doplnky += " check up"
+        If Vstup.Contains("checkups") Then Doplnky += " check ups"
+        If Vstup.Contains("seat belt") Then Doplnky += " seatbelt"
+        If Vstup.Contains("seat belts") Then Doplnky += " seatbelts"
 
-        If Vstup.Contains("cancelling") Then DoplnekSelectors2 += " canceling"
+        If Vstup.Contains("cancelling") Then Doplnky += " canceling"
 
-        If Vstup.Contains("they are") Then DoplnekSelectors2 += " they're"
+        If Vstup.Contains("they are") Then Doplnky += " they're"
 
-        If Vstup.Contains("moustache") Then DoplnekSelectors2 += " mustache"
-        If Vstup.Contains("take out") Then DoplnekSelectors2 += " takeout"
-        If Vstup.Contains("ways") Then DoplnekSelectors2 += " vase"
-        If Vstup.Contains("race") Then DoplnekSelectors2 += " vase"
-        If Vstup.Contains("hard working") Then DoplnekSelectors2 += " hardworking"
-        If Vstup.Contains("stomach ache") Then DoplnekSelectors2 += " stomachache"
+        If Vstup.Contains("moustache") Then Doplnky += " mustache"
+        If Vstup.Contains("take out") Then Doplnky += " takeout"
+        If Vstup.Contains("ways") Then Doplnky += " vase"
+        If Vstup.Contains("race") Then Doplnky += " vase"
+        If Vstup.Contains("hard working") Then Doplnky += " hardworking"
+        If Vstup.Contains("stomach ache") Then Doplnky += " stomachache"
 
-        If Vstup.Contains("grandmother") Then DoplnekSelectors2 += " grandma"
-        If Vstup.Contains("co workers") Then DoplnekSelectors2 += " coworkers"
-        If Vstup.Contains("co worker") Then DoplnekSelectors2 += " coworker"
-        If Vstup.Contains("leveled of") Then DoplnekSelectors2 += " leveled off"
-        If Vstup.Contains("leveling of") Then DoplnekSelectors2 += " leveling off"
-        If Vstup.Contains("base") Then DoplnekSelectors2 += " vase"
-        If Vstup.Contains("okay") Then DoplnekSelectors2 += " ok"
+        If Vstup.Contains("grandmother") Then Doplnky += " grandma"
+        If Vstup.Contains("co workers") Then Doplnky += " coworkers"
+        If Vstup.Contains("co worker") Then Doplnky += " coworker"
+        If Vstup.Contains("leveled of") Then Doplnky += " leveled off"
+        If Vstup.Contains("leveling of") Then Doplnky += " leveling off"
+        If Vstup.Contains("base") Then Doplnky += " vase"
+        If Vstup.Contains("okay") Then Doplnky += " ok"
 
         '-----------------------------------------------------------------------------------------sloupec tvarů s apostrofem
-        If Vstup.Contains("i'm") Then DoplnekSelectors2 += " i am"
-        If Vstup.Contains("i've") Then DoplnekSelectors2 += " i have"
+        If Vstup.Contains("i'm") Then Doplnky += " i am"
+        If Vstup.Contains("i've") Then Doplnky += " i have"
 
         ' The specific forms "it's" and "who's" are checked first. Only when neither appears does
         ' any other "'s" add a bare " is", so at most one of these three is added.
         If Vstup.Contains("it's") Then
-            DoplnekSelectors2 += " it is"
+            Doplnky += " it is"
         ElseIf Vstup.Contains("who's") Then
-            DoplnekSelectors2 += " who is"
+            Doplnky += " who is"
         Else
-            If Vstup.Contains("'s") Then DoplnekSelectors2 += " is"
+            If Vstup.Contains("'s") Then Doplnky += " is"
         End If
 
         ' The same first-match-wins chain applies here. A generic " not" is added only when none
         ' of the listed contractions is present.
         If Vstup.Contains("aren't") Then
-            DoplnekSelectors2 += " are not"
+            Doplnky += " are not"
         ElseIf Vstup.Contains("hadn't") Then
-            DoplnekSelectors2 += " had not"
+            Doplnky += " had not"
         ElseIf Vstup.Contains("hasn't") Then
-            DoplnekSelectors2 += " has not"
+            Doplnky += " has not"
         ElseIf Vstup.Contains("didn't") Then
-            DoplnekSelectors2 += " did not"
+            Doplnky += " did not"
         ElseIf Vstup.Contains("you're") Then
-            DoplnekSelectors2 += " you are"
+            Doplnky += " you are"
         ElseIf Vstup.Contains("weren't") Then
-            DoplnekSelectors2 += " were not"
+            Doplnky += " were not"
         Else
-            If Vstup.Contains("n't") Then DoplnekSelectors2 += " not"
+            If Vstup.Contains("n't") Then Doplnky += " not"
         End If
 
-        If Vstup.Contains("'ll") Then DoplnekSelectors2 += " will"
-        If Vstup.Contains("'ve") Then DoplnekSelectors2 += " have"
-        If Vstup.Contains("'re") Then DoplnekSelectors2 += " are"
+        If Vstup.Contains("'ll") Then Doplnky += " will"
+        If Vstup.Contains("'ve") Then Doplnky += " have"
+        If Vstup.Contains("'re") Then Doplnky += " are"
 
         ' Unlike the word variants, these lines append a whole copy of the current sentence with
         ' the phrase contracted.
-        If Vstup.Contains("we will") Then DoplnekSelectors2 += (Replace(Vstup, " we will ", " we'll "))
-        If Vstup.Contains("it will") Then DoplnekSelectors2 += (Replace(Vstup, " it will ", " it'll "))
-        If Vstup.Contains("it would") Then DoplnekSelectors2 += (Replace(Vstup, " it would ", " it'd "))
-        If Vstup.Contains("want") Then DoplnekSelectors2 += (Replace(Vstup, " want ", " won't "))
+        If Vstup.Contains("we will") Then Doplnky += (Replace(Vstup, " we will ", " we'll "))
+        If Vstup.Contains("it will") Then Doplnky += (Replace(Vstup, " it will ", " it'll "))
+        If Vstup.Contains("it would") Then Doplnky += (Replace(Vstup, " it would ", " it'd "))
+        If Vstup.Contains("want") Then Doplnky += (Replace(Vstup, " want ", " won't "))
 
         ' The original input is appended so that the uncontracted wording remains matchable.
-        If Vstup.Contains("there's") Then DoplnekSelectors2 += " " & SlovoPuvodni
-        If Vstup.Contains("we'll") Then DoplnekSelectors2 += " " & SlovoPuvodni
+        If Vstup.Contains("there's") Then Doplnky += " " & SlovoPuvodni
+        If Vstup.Contains("we'll") Then Doplnky += " " & SlovoPuvodni
 
         '-----------------------------------------------------------------------------------------ODEsLÁNÍ
         Vstup = System.Text.RegularExpressions.Regex.Replace(Vstup, " {2,}", " ").Trim
 
         ' Logging happens here, after cleanup, so the box shows exactly the returned text.
         If Ladeni Then
-            RichTextBox1.AppendText(Vstup & DoplnekSelectors2 & vbNewLine)
+            RichTextBox1.AppendText(Vstup & Doplnky & vbNewLine)
             RichTextBox1.ScrollToCaret()
         End If
 
         ' The variants start with a space or the original text, so they follow the sentence as
         ' extra words.
-        Return Vstup & DoplnekSelectors2
+        Return Vstup & Doplnky
 
     End Function
 

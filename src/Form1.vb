@@ -537,7 +537,7 @@ Partial Public Class Form1
                                 Dim kandidat = -1
                                 Dim prekryvajiciKandidat = -1
                                 Dim prekryvajici As New List(Of Integer())
-                                Dim seStezny = False
+                                Dim sePrekryvaji = False
                                 Dim kandidat2 As String
                                 ' On the first tile click only the last 100 characters are used.
                                 ' After that the full dictation is used, so phrases already spoken
@@ -595,7 +595,7 @@ Partial Public Class Form1
                                             ' {7,10}, which overlap, so "green tea" is clicked
                                             ' instead of the earlier "i".
                                             If i <> j And prekryvajici(i)(0) <= prekryvajici(j)(0) And prekryvajici(i)(0) + prekryvajici(i)(1) > prekryvajici(j)(0) Then
-                                                seStezny = True
+                                                sePrekryvaji = True
                                                 If Ladeni Then
                                                     RichTextBox1.AppendText(prekryvajici(i)(0) & " + " & prekryvajici(i)(1) & " : " & prekryvajici(j)(0) & " + " & prekryvajici(j)(1) & "   |" & kontrolovanyText & vbCrLf)
                                                     RichTextBox1.ScrollToCaret()
@@ -606,7 +606,7 @@ Partial Public Class Form1
                                 End If
                                 ' With overlapping matches the longest tile is preferred;
                                 ' otherwise the tile spoken first is clicked.
-                                If seStezny Then
+                                If sePrekryvaji Then
                                     prekryvajiciKandidat = kandidat
                                 End If
                                 If prekryvajiciKandidat > -1 Then
