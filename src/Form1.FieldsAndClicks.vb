@@ -114,7 +114,7 @@ Partial Public Class Form1
     Friend WithEvents Timer11 As System.Windows.Forms.Timer
     Friend WithEvents CheckBox6 As CheckBox
 
-    Private Sub RichTextBox1_DoubleClickSeznam(sender As Object, e As EventArgs) Handles MyBase.DoubleClick
+    Private Sub Form1_DoubleClick(sender As Object, e As EventArgs) Handles MyBase.DoubleClick
         ' Builds a report of every sentence logged as complete: the fourth column (index 3) holds
         ' the sentence, and each distinct sentence gets one line with its sentence count.
         Dim MssRows() As Data.DataRow = lower.Select("Kurz = 'Komplet'")
@@ -218,7 +218,6 @@ Partial Public Class Form1
                 ' Counts distinct translations with the same lookup and dedupe as the report
                 ' handler. Here the lowercased sentence is used as the search key.
                 Dim MssRows_Slovicko() As Data.DataRow = lower.Select("Cesky = '" & VetaZadaniPosledni.ToLower.Replace("'", "''") & "'")
-                Dim TimeStam As String
                 If MssRows_Slovicko.Count > 0 Then
                     'Bez pomlček a otazníků
                     Dim RozpisVeta(MssRows_Slovicko.Count - 1) As String
@@ -271,13 +270,12 @@ Partial Public Class Form1
                         Next
                     End If
                 End If
-                ' The timestamp is kept as text with milliseconds and an AM/PM designator, so rows
+                ' Cas gets the timestamp as text with milliseconds and an AM/PM designator, so rows
                 ' logged within the same second still get distinct values.
-                TimeStam = String.Format("{0:dd.MM.yyyy HH:mm:ss.fff tt}", Now)
                 ' The new row reuses the table's columns: Dovednost holds the sentence, Anglicky
                 ' holds the user and Cesky holds the count as text.
                 row = table.NewRow
-                row("Cas") = TimeStam
+                row("Cas") = String.Format("{0:dd.MM.yyyy HH:mm:ss.fff tt}", Now)
                 row("Overeno") = 0
                 row("Kurz") = "Komplet"
                 row("Dovednost") = VetaZadaniPosledni

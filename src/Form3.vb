@@ -233,21 +233,21 @@ Public Class Form3
             Me.DataGridView2.Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable
             Me.DataGridView2.Columns(1).SortMode = DataGridViewColumnSortMode.NotSortable
 
-            Dim trObj1 As DataGridViewCell
+            Dim bunka1 As DataGridViewCell
             For i As Integer = 0 To DataGridView1.Rows.Count - 1
-                trObj1 = DataGridView1.Rows(i).Cells("Borec")
+                bunka1 = DataGridView1.Rows(i).Cells("Borec")
                 ' Besides coloring the user's row, setting CurrentCell scrolls the grid to it. The
                 ' SelectionChanged handler then clears the selection, so only the yellow color
                 ' remains.
-                If trObj1.Value IsNot DBNull.Value AndAlso CStr(trObj1.Value) = Form1.uzivatel Then
+                If bunka1.Value IsNot DBNull.Value AndAlso CStr(bunka1.Value) = Form1.uzivatel Then
                     DataGridView1.Rows(i).DefaultCellStyle.BackColor = Color.FromArgb(255, 222, 0)
                     DataGridView1.CurrentCell = DataGridView1.Rows(i).Cells(0)
                 End If
             Next
 
             For i As Integer = 0 To DataGridView2.Rows.Count - 1
-                Dim trObj2 As DataGridViewCell = DataGridView2.Rows(i).Cells("Borec")
-                If trObj2.Value IsNot DBNull.Value AndAlso CStr(trObj2.Value) = Form1.uzivatel Then
+                Dim bunka2 As DataGridViewCell = DataGridView2.Rows(i).Cells("Borec")
+                If bunka2.Value IsNot DBNull.Value AndAlso CStr(bunka2.Value) = Form1.uzivatel Then
                     DataGridView2.Rows(i).DefaultCellStyle.BackColor = Color.FromArgb(255, 222, 0)
                     DataGridView2.CurrentCell = DataGridView2.Rows(i).Cells(0)
                 End If
@@ -362,11 +362,7 @@ Public Class Form3
             grid.RowHeadersWidth = CInt(size.Width + 20)
         End If
         ' 
-        ' just use another color for the text forecolor 
-        ' 
-        Dim b As Brush = Brushes.Black
-        ' 
-        ' and draw the row number (in the RowPostPaint event 
+        ' draw the row number (in the RowPostPaint event 
         ' the e.RowBounds are just about correct even if the 
         ' grid is scrolled and not all rows are visible) 
         ' 
@@ -378,7 +374,7 @@ Public Class Form3
         Else
             ' The number and a dot are drawn 15 pixels into the row header and centered
             ' vertically.
-            e.Graphics.DrawString(rowNumber + ".", grid.RowHeadersDefaultCellStyle.Font, b, e.RowBounds.Location.X + 15, e.RowBounds.Location.Y + ((e.RowBounds.Height - size.Height) / 2))
+            e.Graphics.DrawString(rowNumber + ".", grid.RowHeadersDefaultCellStyle.Font, Brushes.Black, e.RowBounds.Location.X + 15, e.RowBounds.Location.Y + ((e.RowBounds.Height - size.Height) / 2))
         End If
     End Sub
 End Class
