@@ -429,11 +429,8 @@ Partial Public Class Form1
 
                 ' The timestamp uses a 24-hour clock with milliseconds, followed by the current
                 ' culture's AM/PM designator.
-                Dim cas As String = String.Format("{0:dd.MM.yyyy HH:mm:ss.fff tt}", Now())
-
-
                 row = table.NewRow()
-                row("Cas") = cas
+                row("Cas") = String.Format("{0:dd.MM.yyyy HH:mm:ss.fff tt}", Now())
                 row("Overeno") = 0
                 row("Kurz") = "Score"
                 row("Dovednost") = "Message"
