@@ -256,41 +256,41 @@ Partial Public Class Form1
             ElseIf collection1.Count = 2 Then
                 BankaSlov = False
                 pomocnaZadani = "(neuznáno)"
-                Dim pomocnaUcelova1 As String = collection1(0).Text.Trim
-                Dim pomocnaUcelova2 As String = collection1(1).Text.Trim
+                Dim chybaText1 As String = collection1(0).Text.Trim
+                Dim chybaText2 As String = collection1(1).Text.Trim
                 collection1 = driver.FindElements(By.CssSelector(OdpovedChybaNazev))
                 If collection1.Count = 2 Then
                     ' In blank exercises only the solution matters, and the prompt keeps its
                     ' blank. In speaking exercises only the meaning is kept, as the answer.
                     If zadani.Contains("___") Then
-                        If collection1(0).Text.Trim = "Správné řešení:" Then odpoved = pomocnaUcelova1
-                        If collection1(1).Text.Trim = "Správné řešení:" Then odpoved = pomocnaUcelova2
-                        If collection1(0).Text.Trim = "Correct solution:" Then odpoved = pomocnaUcelova1
-                        If collection1(1).Text.Trim = "Correct solution:" Then odpoved = pomocnaUcelova2
+                        If collection1(0).Text.Trim = "Správné řešení:" Then odpoved = chybaText1
+                        If collection1(1).Text.Trim = "Správné řešení:" Then odpoved = chybaText2
+                        If collection1(0).Text.Trim = "Correct solution:" Then odpoved = chybaText1
+                        If collection1(1).Text.Trim = "Correct solution:" Then odpoved = chybaText2
                     ElseIf typ = "Řekněte tuto větu" Or typ = "Speak this sentence" Then
-                        If collection1(0).Text.Trim = "Význam:" Then odpoved = pomocnaUcelova1
-                        If collection1(1).Text.Trim = "Význam:" Then odpoved = pomocnaUcelova2
-                        If collection1(0).Text.Trim = "Meaning:" Then odpoved = pomocnaUcelova1
-                        If collection1(1).Text.Trim = "Meaning:" Then odpoved = pomocnaUcelova2
+                        If collection1(0).Text.Trim = "Význam:" Then odpoved = chybaText1
+                        If collection1(1).Text.Trim = "Význam:" Then odpoved = chybaText2
+                        If collection1(0).Text.Trim = "Meaning:" Then odpoved = chybaText1
+                        If collection1(1).Text.Trim = "Meaning:" Then odpoved = chybaText2
                     Else
                         ' Otherwise the "meaning" text replaces the page prompt and the "solution"
                         ' text becomes the answer. This gives a full sentence pair even after a
                         ' wrong attempt.
                         If collection1(0).Text.Trim = "Správné řešení:" And collection1(1).Text.Trim = "Význam:" Then
-                            odpoved = pomocnaUcelova1
-                            zadani = pomocnaUcelova2
+                            odpoved = chybaText1
+                            zadani = chybaText2
                         End If
                         If collection1(0).Text.Trim = "Význam:" And collection1(1).Text.Trim = "Správné řešení:" Then
-                            zadani = pomocnaUcelova1
-                            odpoved = pomocnaUcelova2
+                            zadani = chybaText1
+                            odpoved = chybaText2
                         End If
                         If collection1(0).Text.Trim = "Correct solution:" And collection1(1).Text.Trim = "Meaning:" Then
-                            odpoved = pomocnaUcelova1
-                            zadani = pomocnaUcelova2
+                            odpoved = chybaText1
+                            zadani = chybaText2
                         End If
                         If collection1(0).Text.Trim = "Meaning:" And collection1(1).Text.Trim = "Correct solution:" Then
-                            zadani = pomocnaUcelova1
-                            odpoved = pomocnaUcelova2
+                            zadani = chybaText1
+                            odpoved = chybaText2
                         End If
                     End If
                 End If
@@ -917,37 +917,37 @@ Partial Public Class Form1
                                         Next
                                         Dim TlacitkoBankaNenalezeno As Boolean = False
                                         For k As Integer = 1 To 12
-                                            For Each odpovedSeparrate As String In Nalezeno
+                                            For Each nalezenaOdpoved As String In Nalezeno
                                                 If Ladeni = True Then
-                                                    RichTextBox1.AppendText(odpovedSeparrate & vbCrLf)
+                                                    RichTextBox1.AppendText(nalezenaOdpoved & vbCrLf)
                                                     RichTextBox1.ScrollToCaret()
                                                 End If
                                                 Dim odpovedSlova() As String
                                                 Select Case k
                                                     Case 1
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Trim.Split(" ")
                                                     Case 2
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("n't", " n't").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("n't", " n't").Trim.Split(" ")
                                                     Case 3
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("'s", " 's").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("'s", " 's").Trim.Split(" ")
                                                     Case 4
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("o'clock", "o 'clock").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("o'clock", "o 'clock").Trim.Split(" ")
                                                     Case 5
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("n't", " n't").Replace("o'clock", "o 'clock").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("n't", " n't").Replace("o'clock", "o 'clock").Trim.Split(" ")
                                                     Case 6
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Trim.Split(" ")
                                                     Case 7
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("n't", " n't").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("n't", " n't").Trim.Split(" ")
                                                     Case 8
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("'s", " 's").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("'s", " 's").Trim.Split(" ")
                                                     Case 9
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("o'clock", "o 'clock").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("o'clock", "o 'clock").Trim.Split(" ")
                                                     Case 10
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("n't", " n't").Replace("o'clock", "o 'clock").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace(":", "").Replace("n't", " n't").Replace("o'clock", "o 'clock").Trim.Split(" ")
                                                     Case 11
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("let's", "let 's").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("let's", "let 's").Trim.Split(" ")
                                                     Case 12
-                                                        odpovedSlova = odpovedSeparrate.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("'re", " 're").Trim.Split(" ")
+                                                        odpovedSlova = nalezenaOdpoved.ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Replace("-", " ").Replace(":", "").Replace("'re", " 're").Trim.Split(" ")
                                                 End Select
                                                 TlacitkoBankaNenalezeno = False
                                                 slovaBankaIndex.Clear()
@@ -995,7 +995,7 @@ Partial Public Class Form1
                                                     ' answer keeps the sentence heard by the microphone,
                                                     ' and full autocontinue starts Timer9.
                                                     If Brutus Or HledejNonstop Or (docestiny = True And CheckBox2.Checked = True) Then
-                                                        odpoved = odpovedSeparrate
+                                                        odpoved = nalezenaOdpoved
                                                         vyplneno = True
                                                         PosledniAuto = Now
                                                     Else
@@ -1479,11 +1479,11 @@ Partial Public Class Form1
                     ' answer and 4 spaces, and half of it fits the widest answer plus 2. Example:
                     ' sirka 80 with a 20-character prompt and a 25-character answer gives two
                     ' columns at 40.
-                    Dim sirkaNevalzeno As Integer = odpoved.Length
+                    Dim sirkaOdpovedi As Integer = odpoved.Length
                     For Each nalezenoSlovo In Alternativy
-                        If nalezenoSlovo.Length > sirkaNevalzeno Then sirkaNevalzeno = nalezenoSlovo.Length
+                        If nalezenoSlovo.Length > sirkaOdpovedi Then sirkaOdpovedi = nalezenoSlovo.Length
                     Next
-                    If sirka > (zadani.Length + sirkaNevalzeno + 4) And (sirka / 2) > (sirkaNevalzeno + 2) Then
+                    If sirka > (zadani.Length + sirkaOdpovedi + 4) And (sirka / 2) > (sirkaOdpovedi + 2) Then
                         RichTextBox1.AppendText((" " & zadani).PadRight(sirka / 2) & "  " & odpoved & vbCrLf)
                         If Alternativy.Count > 0 Then
                             If Alternativy(0) <> odpoved Then RichTextBox1.AppendText(("  Odpověď " & pomocnaZadani & ":").PadRight(sirka / 2) & "  " & Alternativy(0) & vbCrLf)

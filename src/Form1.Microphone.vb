@@ -31,7 +31,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Ladeni As Boolean
     ''' <summary>
-    ''' Cleared together with PosledniSlovickaCounter by MicrofonReset so counting starts again from
+    ''' Cleared together with PosledniSlovickaCounter by MikrofonReset so counting starts again from
     ''' an empty state.
     ''' </summary>
     Private PosledniPreneseno As String
@@ -301,7 +301,7 @@ Partial Public Class Form1
     ''' Handles Button2.Click: it resets the transfer state and empties the lesson's answer field so
     ''' dictation can start again.
     ''' </summary>
-    Private Sub MicrofonReset(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub MikrofonReset(sender As Object, e As EventArgs) Handles Button2.Click
         Try
             AppActivate(BrowserProcID)
         Catch ex As Exception
@@ -310,18 +310,18 @@ Partial Public Class Form1
         PosledniPreneseno = ""
         TextBox3.Text = ""
         Try
-            Dim odpovedimd2 As ReadOnlyCollection(Of IWebElement) = driver.FindElements(By.CssSelector(TextovePoleSOdpovedi))
-            If odpovedimd2.Count > 0 Then
+            Dim odpovedniPole As ReadOnlyCollection(Of IWebElement) = driver.FindElements(By.CssSelector(TextovePoleSOdpovedi))
+            If odpovedniPole.Count > 0 Then
                 ' Each pass presses End, then Shift+Home to select back to the start of the
                 ' caret's line, and then deletes the selection. In a multi-line field one pass
                 ' removes only the current line, so three passes clear up to three lines; in a
                 ' one-line input the later passes find it already empty.
-                odpovedimd2(0).SendKeys(OpenQA.Selenium.Keys.End + OpenQA.Selenium.Keys.Shift + OpenQA.Selenium.Keys.Home)
-                odpovedimd2(0).SendKeys(OpenQA.Selenium.Keys.Delete)
-                odpovedimd2(0).SendKeys(OpenQA.Selenium.Keys.End + OpenQA.Selenium.Keys.Shift + OpenQA.Selenium.Keys.Home)
-                odpovedimd2(0).SendKeys(OpenQA.Selenium.Keys.Delete)
-                odpovedimd2(0).SendKeys(OpenQA.Selenium.Keys.End + OpenQA.Selenium.Keys.Shift + OpenQA.Selenium.Keys.Home)
-                odpovedimd2(0).SendKeys(OpenQA.Selenium.Keys.Delete)
+                odpovedniPole(0).SendKeys(OpenQA.Selenium.Keys.End + OpenQA.Selenium.Keys.Shift + OpenQA.Selenium.Keys.Home)
+                odpovedniPole(0).SendKeys(OpenQA.Selenium.Keys.Delete)
+                odpovedniPole(0).SendKeys(OpenQA.Selenium.Keys.End + OpenQA.Selenium.Keys.Shift + OpenQA.Selenium.Keys.Home)
+                odpovedniPole(0).SendKeys(OpenQA.Selenium.Keys.Delete)
+                odpovedniPole(0).SendKeys(OpenQA.Selenium.Keys.End + OpenQA.Selenium.Keys.Shift + OpenQA.Selenium.Keys.Home)
+                odpovedniPole(0).SendKeys(OpenQA.Selenium.Keys.Delete)
             End If
         Catch ex As Exception
         End Try
