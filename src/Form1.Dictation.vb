@@ -267,11 +267,11 @@ Partial Public Class Form1
                                 ' The expected word is stripped of punctuation and lowercased
                                 ' before being cut to the same 7-character key as the transcript
                                 ' words.
-                                Dim textx As String = SlovaNalezeno(i2)(i).ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Trim.PadRight(7, " ").Substring(0, 7)
+                                Dim klicSlova As String = SlovaNalezeno(i2)(i).ToLower.Replace("?", "").Replace("!", "").Replace(".", "").Replace(",", "").Trim.PadRight(7, " ").Substring(0, 7)
                                 ' Words whose key occurs in this fixed list are accepted as 888
                                 ' without being heard, but only once the transcript has at least
                                 ' as many words as this word's index plus one.
-                                If "františ kateřin žofie  matěj  žofie's matěj's katerin anna   brno   dlouhá dvořák dvořáko dvořák' jakub  jakub's jitka  jitka's krátká martin martin' milan  mr     mrs    nová   novotná novotný rhine  vltava ".Contains(textx) And PoleHodnot.Count - 1 >= i Then
+                                If "františ kateřin žofie  matěj  žofie's matěj's katerin anna   brno   dlouhá dvořák dvořáko dvořák' jakub  jakub's jitka  jitka's krátká martin martin' milan  mr     mrs    nová   novotná novotný rhine  vltava ".Contains(klicSlova) And PoleHodnot.Count - 1 >= i Then
                                     pole(i2, i) = 888
                                 Else
                                     ' Each expected word takes the first matching transcript index
@@ -279,7 +279,7 @@ Partial Public Class Form1
                                     ' e.g. for "the cat and the dog" spoken exactly, the first
                                     ' "the" gets 0 and the second "the" gets 3.
                                     For i3 = 0 To PoleHodnot.Count - 1
-                                        If PoleHodnot(i3) = textx Then
+                                        If PoleHodnot(i3) = klicSlova Then
                                             Dim JeNaHorsiPozici As Boolean = False
                                             For i4 = 0 To i - 1
                                                 If pole(i2, i4) = i3 Then
@@ -300,7 +300,7 @@ Partial Public Class Form1
                                     If Not SlovaDuplicita(i2, i) Then
                                         'pokud stejné slovo ještě není nalezeno zde, a je postě napříč více větama = příznak 777
                                         For i3 = 0 To PoleHodnot2.Count - 1
-                                            If PoleHodnot2(i3) = textx AndAlso pole(i2, i) = -1 Then
+                                            If PoleHodnot2(i3) = klicSlova AndAlso pole(i2, i) = -1 Then
                                                 pole(i2, i) = 777
                                                 Exit For
                                             End If

@@ -324,7 +324,7 @@ Public Class Form2
                 RichTextBox1.ScrollToCaret()
             End If
             Dim Bot As ReadOnlyCollection(Of IWebElement) = Chat(0).FindElements(By.CssSelector("[class='pb-chat-bubble pb-chat-bubble__bot']"))
-            Dim Off As Integer = 0
+            Dim Posun As Integer = 0
 
             ' A new bubble is taken only once VyslovOdpoved has finished the previous reply and
             ' cleared Odpoved; until then it waits for a later tick.
@@ -332,11 +332,11 @@ Public Class Form2
                 PosledniBot = Bot.Count - 1
                 ' Walks back over up to 5 trailing bubbles containing "***" or "account" to find
                 ' the last real reply. Example: if the last two bubbles are an account notice and
-                ' a "***" line, Off ends at 2 and the reply is taken from the third-from-last
+                ' a "***" line, Posun ends at 2 and the reply is taken from the third-from-last
                 ' bubble.
                 For d = 1 To 5
-                    If Bot(PosledniBot - Off).Text.Contains("***") Or Bot(PosledniBot - Off).Text.ToLower.Contains("account") Then
-                        Off += 1
+                    If Bot(PosledniBot - Posun).Text.Contains("***") Or Bot(PosledniBot - Posun).Text.ToLower.Contains("account") Then
+                        Posun += 1
                     End If
                 Next
                 If Bot(PosledniBot).Text.ToLower.Contains("please set up an account") Then
@@ -346,9 +346,9 @@ Public Class Form2
                 ' address is not split; otherwise ". " is inserted after every dot and double
                 ' spaces are collapsed.
                 If Bot(PosledniBot).Text.Contains("www") Then
-                    Odpoved = Bot(PosledniBot - Off).Text.TrimStart("."c)
+                    Odpoved = Bot(PosledniBot - Posun).Text.TrimStart("."c)
                 Else
-                    Odpoved = Bot(PosledniBot - Off).Text.TrimStart("."c).Replace(".", ". ").Replace("  ", " ")
+                    Odpoved = Bot(PosledniBot - Posun).Text.TrimStart("."c).Replace(".", ". ").Replace("  ", " ")
                 End If
                 ' Pro delší texty delší odstup
                 If PosledniHistory > -1 Then Timer2.Interval = History(PosledniHistory).Length * 10 + 1000
